@@ -75,7 +75,7 @@ Public Class frmInPutData
             Dim iDex As Integer = 0
 
             If blDBF = True Then
-                iDex = ConnStr.LastIndexOf("\")
+                iDex = ConnStr.LastIndexOf(IO.Path.DirectorySeparatorChar)
                 DbfFileName = Mid(ConnStr, iDex + 2, Len(ConnStr) - iDex - 1)
                 Return Microsoft.VisualBasic.Left(ConnStr, iDex + 1)
             Else

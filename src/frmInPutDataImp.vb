@@ -83,7 +83,7 @@ Public Class frmInPutDataImp
 
             If blDBF Then
                 Dim iSetpos As Integer = 0
-                iSetpos = strPath.LastIndexOf("\")
+                iSetpos = strPath.LastIndexOf(IO.Path.DirectorySeparatorChar)
                 DbfFileName = Mid(strPath, iSetpos + 2, Len(strPath) - iSetpos - 1)
                 Return Strings.Left(strPath, iSetpos + 1)
             Else

@@ -31,6 +31,8 @@ Public Class frmOutPutData
                 gUserInfo = lvUserInfo
                 Me.cFunName = sFunName
                 OutTable = OutputTable
+                CommonFunction.FillGridData(fgQuery, OutputTable, True, True)
+                OutGrid = fgQuery
             End If
         Catch ex As Exception
             ' Constructor errors are reported, not rethrown, so the form is still built without a
@@ -68,12 +70,12 @@ Public Class frmOutPutData
         Try
             gUserInfo.AppInfo(Me, "正在导出数据到Excel……")
 
-            isubString = sOutputPath.LastIndexOf("\")
-            ' Mid is 1-based, so the name starts just after the last backslash and drops a
+            isubString = sOutputPath.LastIndexOf(IO.Path.DirectorySeparatorChar)
+            ' Mid is 1-based, so the name starts just after the last separator and drops a
             ' four-character extension. For "C:\out\abc.dbf", isubString is 6, giving Mid(path, 8,
             ' 14 - 6 - 5) = "abc".
             sOutputName = Mid(sOutputPath, isubString + 2, Len(sOutputPath) - isubString - 5)
-            ' The directory keeps its trailing backslash, e.g. "C:\out\"; with no backslash,
+            ' The directory keeps its trailing separator, e.g. "C:\out\"; with no separator,
             ' isubString is -1 and it is empty.
             sOutputDir = Microsoft.VisualBasic.Left(sOutputPath, isubString + 1)
             cOutputExcel.blShowExcel = gUserInfo.ShowExcel
