@@ -9,7 +9,7 @@ Namespace TorriZa.EduExamManage.PrintManager
         Public c1ppv As New PreviewControl With {.Dock = DockStyle.Fill}
         Public pReportCaption As String = ""
 
-        Public Sub New(ByVal userInfo As Object)
+        Public Sub New(ByVal userInfo As TorriZa.PlugIn.UserBase.UserInfo)
             Text = "打印预览"
             Size = New Size(800, 600)
             Controls.Add(c1ppv)
