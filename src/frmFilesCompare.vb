@@ -248,8 +248,8 @@ Public Class frmFilesCompare
 
     Private Sub butOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butOK.Click
         Try
-            blSure = True
             Save()
+            blSure = True
             ' New_Code must be set before Close, because the Closing handler only asks for
             ' confirmation while it is still False.
             cParentFrm.New_Code = True

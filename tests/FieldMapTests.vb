@@ -81,4 +81,32 @@ Public Class FieldMapTests
         Assert.False(map.Visible)
         Assert.False(map.blSure)
     End Sub
+
+    ' The import form's own map: a refused 确定 and then a cancel must not count as the user's confirmation.
+    <Fact>
+    Public Sub CancelAfterRefusedOkCancelsTheImport()
+        Dim xls As String = WriteXls(Path.Combine(NewFolder(), "stu.xls"), "学生", {"学生编号", "名字"}, {"1234560001", "张三"})
+        Dim form As New frmInPutData(User.DBAccess, "Student", User, "学生信息")
+        form.Show()
+        CType(Find(form, "radExcel"), RadioButton).Checked = True
+        Answering(Sub(d) PickFile(d, xls), Sub() CType(Find(form, "butBrow"), Button).PerformClick())
+        Dim map As frmFilesCompare = Nothing
+        Dim messages As New List(Of String)
+        Answering(Sub(d)
+                      If TypeOf d Is frmFilesCompare Then
+                          map = CType(d, frmFilesCompare)
+                          map.butOK.PerformClick()
+                          map.butQuit.PerformClick()
+                      ElseIf MessageText(d) = "您真的要放弃本次编辑吗 ？" Then
+                          Click(d, "Yes")
+                      ElseIf MessageText(d) IsNot Nothing Then
+                          messages.Add(MessageText(d))
+                          Click(d, "OK")
+                      End If
+                  End Sub, Sub() CType(Find(form, "btnSure"), Button).PerformClick())
+        Assert.False(map.blSure)
+        Assert.Empty(messages)
+        Assert.Equal("提示：用户取消操作", Status(form))
+        Assert.Empty(Query(User, "SELECT * FROM Student").Rows)
+    End Sub
 End Class
