@@ -14,13 +14,19 @@ Public Class AddEncrypt
     Public Function GenerateKey() As String
         Dim objDESProvider As DESCryptoServiceProvider
         objDESProvider = CType(DESCryptoServiceProvider.Create(), DESCryptoServiceProvider)
-        Return System.Text.Encoding.ASCII.GetString(objDESProvider.Key)
+        Return System.Text.Encoding.ASCII.GetString(Array.ConvertAll(objDESProvider.Key, Function(b) CByte(b And &H7F)))
     End Function
 
 
     Public Sub EncryptFile(ByVal sInputFilename As String, _
           ByVal sOutputFilename As String, _
              ByVal sKey As String)
+
+        Dim objDESProvider As New _
+            DESCryptoServiceProvider()
+
+        objDESProvider.Key = System.Text.Encoding.ASCII.GetBytes(sKey)
+        objDESProvider.IV = System.Text.Encoding.ASCII.GetBytes(sKey)
 
         Dim objFileStreamI As FileStream = New _
             FileStream(sInputFilename, FileMode.Open, _
@@ -29,12 +35,6 @@ Public Class AddEncrypt
         Dim objFileStreamO As FileStream = New _
             FileStream(sOutputFilename, FileMode.Create, _
                FileAccess.Write)
-
-        Dim objDESProvider As New _
-            DESCryptoServiceProvider()
-
-        objDESProvider.Key = System.Text.Encoding.ASCII.GetBytes(sKey)
-        objDESProvider.IV = System.Text.Encoding.ASCII.GetBytes(sKey)
 
         Dim objICryptoTrans As ICryptoTransform = objDESProvider.CreateEncryptor()
 
@@ -88,8 +88,9 @@ Public Class AddEncrypt
             End If
         Catch ex As Exception
             Throw New Exception( _
-               "错误：加载文件时出现错误")
+               "错误：加载文件时出现错误", ex)
         Finally
+            objFileStream.Close()
             objSW.Close()
         End Try
     End Sub
@@ -106,7 +107,7 @@ Public Class AddEncrypt
         Dim byKey() As Byte = Nothing
         Dim IV() As Byte = {&H12, &H34, &H56, &H78, &H90, &HAB, &HCD, &HEF}
 
-        byKey = System.Text.Encoding.UTF8.GetBytes(strEncrKey.Substring(0, strEncrKey.Length))
+        byKey = System.Text.Encoding.UTF8.GetBytes(strEncrKey.Substring(0, 8))
         Dim des As New DESCryptoServiceProvider()
         Dim inputByteArray() As Byte = System.Text.Encoding.UTF8.GetBytes(strText)
         Dim ms As System.IO.MemoryStream = New System.IO.MemoryStream()

@@ -102,6 +102,7 @@ Public Class frmOutPutData
             Else
                 Throw New CommonException.UserException("请输入正确的导出数据源！")
             End If
+            irow = OutGrid.Rows.Count - 1
             gUserInfo.AppInfo(Me, "数据导出成功! 共计操作数据 [" & CStr(irow) & "] 条")
         Catch ex As Exception
             ' Every failure leaves here as a UserException, so btnSure_Click shows it through
@@ -122,7 +123,7 @@ Public Class frmOutPutData
                 Else
                     sTables = Microsoft.VisualBasic.Left(Me.cFunName, 8)
                 End If
-                SaveFile.FileName = Me.cFunName
+                SaveFile.FileName = sTables
                 SaveFile.ShowDialog()
                 Me.txtPath.Text = SaveFile.FileName
             Else

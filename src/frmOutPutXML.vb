@@ -134,6 +134,7 @@ Public Class frmOutPutXML
             If newView.Count > 0 Then
                 Dim frmLookData As New frmShowInputData(gUserInfo, newView, "毕业打印项审核")
                 frmLookData.ShowDialog()
+                frmLookData.Dispose()
                 gUserInfo.AppInfo(Me, "警告：" & "数据项不完整，请验证后再导出！")
                 Exit Sub
             End If
