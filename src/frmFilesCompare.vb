@@ -56,6 +56,7 @@ Public Class frmFilesCompare
 
             '将源表中所有的字段添加到数组ArrColName中
             Dim ColumnName As DataColumn
+            ArrColName.Clear()
             For Each ColumnName In Source_Table.Columns
                 ArrColName.Add(ColumnName.ColumnName)
             Next

@@ -89,22 +89,25 @@ Public Class frmInPutData
     End Function
     Private Sub ShowSheetName(ByVal sPath As String)
         Dim oapp As New Excel.ApplicationClass
-        oapp.Workbooks.Open(sPath)
-        cboSheetName.Items.Clear()
-        For i As Integer = 1 To oapp.Worksheets.Count
-            Dim st As Excel.Worksheet = oapp.Worksheets(i)
-            cboSheetName.Items.Add(st.Name)
-        Next
-        If cboSheetName.Items.Count > 0 Then
-            cboSheetName.SelectedIndex = 0
-        End If
-        '若有空格，修改后保存打开
-        Dim objExcel As New ExcelAccess
-        objExcel.RemoveSpace(oapp.Workbooks(1).Sheets, cboSheetName.Text.Trim)
-        File.SetAttributes(txtPath.Text.Trim, FileAttributes.Normal)
-        oapp.Workbooks(1).Save()
-        oapp.Workbooks.Close()
-        oapp.Quit()
+        Try
+            oapp.Workbooks.Open(sPath)
+            cboSheetName.Items.Clear()
+            For i As Integer = 1 To oapp.Worksheets.Count
+                Dim st As Excel.Worksheet = oapp.Worksheets(i)
+                cboSheetName.Items.Add(st.Name)
+            Next
+            If cboSheetName.Items.Count > 0 Then
+                cboSheetName.SelectedIndex = 0
+            End If
+            '若有空格，修改后保存打开
+            Dim objExcel As New ExcelAccess
+            objExcel.RemoveSpace(oapp.Workbooks(1).Sheets, cboSheetName.Text.Trim)
+            File.SetAttributes(txtPath.Text.Trim, FileAttributes.Normal)
+            oapp.Workbooks(1).Save()
+            oapp.Workbooks.Close()
+        Finally
+            oapp.Quit()
+        End Try
     End Sub
     Private Function InputData() As Boolean
         Dim Errfiles As New System.Collections.ArrayList
@@ -208,6 +211,8 @@ Public Class frmInPutData
             End If
 
             Return True
+        Catch ex As CommonException.UserException
+            Throw
         Catch ex As Exception
             Throw New Exception(ex.Message)
         End Try
@@ -236,6 +241,8 @@ Public Class frmInPutData
             Dim ds As DataTable = InDBAccess.QueryData(Str, "").Tables(0)
 
             Return ds
+        Catch ex As CommonException.UserException
+            Throw
         Catch ex As Exception
             Throw New Exception(ex.Message)
         End Try
@@ -289,13 +296,14 @@ Public Class frmInPutData
             SubjectTableName = tmpds.Tables("代码描述对照")
             Dim blHasRegName As Boolean = False
 
-            ResultSub = OldImportdt.Columns.Count
+            ResultSub = 0
 
 
             For Each tmpColumn As DataColumn In OldImportdt.Columns
                 If CommonFunction.CheckNull(OldImportdt.Rows(0).Item(tmpColumn), "字符") <> "" And UCase(CommonFunction.CheckNull(OldImportdt.Rows(0).Item(tmpColumn), "字符")) <> "PKID" Then
                     settingFields = DBTableName & "." & tmpColumn.ColumnName & "=TRIM(" & sTempTableName & "." & CommonFunction.CheckNull(OldImportdt.Rows(0).Item(tmpColumn), "字符") & ")"
                     DataConditions = DataConditions & "," & settingFields
+                    ResultSub = ResultSub + 1
 
                     If CommonFunction.CheckNull(tmpColumn.ColumnName, True, True) = "stu_name" Then
                         blHasRegName = True
@@ -485,7 +493,7 @@ Public Class frmInPutData
                         Sqltmp = Sqltmp & " UNION " & _
                             " SELECT " & Mid(ResultExpTmp, 2, Len(ResultExpTmp)) & ",'学号重复' AS 错误原因,'' AS 备注 " & _
                                     "FROM " & sTempTableName & _
-                                    " WHERE " & InRepeateddStuCode
+                                    " WHERE TRIM(" & ResultExplain & ") IN (" & InRepeateddStuCode & ")"
                     End If
                     If DescSubject <> "" Then
                         Sqltmp = Sqltmp & " UNION " & _
@@ -494,16 +502,16 @@ Public Class frmInPutData
                                         " WHERE " & DescSubject & " IS NULL OR TRIM(" & DescSubject & ")=''"
                         If InSubjectCode <> "" Then
                             Sqltmp = Sqltmp & " UNION " & _
-                                " SELECT " & Mid(ResultExpTmp, 2, Len(ResultExpTmp)) & ",'科目不存在' AS 错误原因,S.dm " & _
+                                " SELECT " & Mid(ResultExpTmp, 2, Len(ResultExpTmp)) & ",'科目不存在' AS 错误原因,'' AS 备注 " & _
                                             "FROM " & sTempTableName & _
-                                            " WHERE " & InSubjectCode
+                                            " WHERE TRIM(" & ResultExplain & ") IN (" & InSubjectCode & ")"
                         End If
                     End If
                     If cFunName <> "学生信息" And InStuCode <> "" Then
                         Sqltmp = Sqltmp & " UNION " & _
                             " SELECT " & Mid(ResultExpTmp, 2, Len(ResultExpTmp)) & ",'不存在学籍' AS 错误原因,'' AS 备注 " & _
                                         "FROM " & sTempTableName & _
-                                        " WHERE " & InStuCode
+                                        " WHERE TRIM(" & ResultExplain & ") IN (" & InStuCode & ")"
                     End If
                     Sqltmp = "SELECT *  INTO [Sheet1.DBF] IN 'C:\WINDOWS\Temp' 'dBASE IV;'  FROM (" & Sqltmp & ") A1"
                     ErrTable.DataSet.DataSetName = Sqltmp
@@ -937,6 +945,8 @@ Public Class frmInPutData
             End If
 
             Return True
+        Catch ex As CommonException.UserException
+            Throw
         Catch ex As Exception
             Throw New Exception(ex.Message)
         End Try
@@ -965,6 +975,8 @@ Public Class frmInPutData
             Dim ds As DataTable = InDBAccess.QueryData(Str, "").Tables(0)
 
             Return ds
+        Catch ex As CommonException.UserException
+            Throw
         Catch ex As Exception
             Throw New Exception(ex.Message)
         End Try

@@ -98,26 +98,29 @@ Public Class frmInPutDataImp
     Private Sub ShowSheetName(ByVal sPath As String)
 
         Dim app As New Excel.Application
-        app.Workbooks.Open(sPath)
+        Try
+            app.Workbooks.Open(sPath)
 
-        cboSheetName.Items.Clear()
+            cboSheetName.Items.Clear()
 
-        For i As Integer = 1 To app.Worksheets.Count
+            For i As Integer = 1 To app.Worksheets.Count
 
-            Dim sheet As Excel.Worksheet = app.Worksheets(i)
-            cboSheetName.Items.Add(sheet.Name)
+                Dim sheet As Excel.Worksheet = app.Worksheets(i)
+                cboSheetName.Items.Add(sheet.Name)
 
-        Next
-        If cboSheetName.Items.Count > 0 Then cboSheetName.SelectedIndex = 0
-        '整理文件sheet中单元格内的符号
-        Dim objExcelAccess As New Common.ExcelAccess
-        objExcelAccess.RemoveSpace(app.Workbooks.Item(1).Sheets, cboSheetName.Text.Trim)
+            Next
+            If cboSheetName.Items.Count > 0 Then cboSheetName.SelectedIndex = 0
+            '整理文件sheet中单元格内的符号
+            Dim objExcelAccess As New Common.ExcelAccess
+            objExcelAccess.RemoveSpace(app.Workbooks.Item(1).Sheets, cboSheetName.Text.Trim)
 
-        System.IO.File.SetAttributes(txtPath.Text.Trim, IO.FileAttributes.Normal)
+            System.IO.File.SetAttributes(txtPath.Text.Trim, IO.FileAttributes.Normal)
 
-        app.Workbooks.Item(1).Save()
-        app.Workbooks.Close()
-        app.Quit()
+            app.Workbooks.Item(1).Save()
+            app.Workbooks.Close()
+        Finally
+            app.Quit()
+        End Try
 
     End Sub
 
@@ -187,6 +190,8 @@ Public Class frmInPutDataImp
             End If
             Call StartInput(Me.InputTableName, ExeclStr)
             Return True
+        Catch ex As UserException
+            Throw
         Catch ex As Exception
             Throw New System.Exception(ex.Message)
         End Try
@@ -224,6 +229,8 @@ Public Class frmInPutDataImp
             Dim objSourceTable As DataTable = Me.InDBAccess.QueryData(SourceCol, "").Tables(0)
 
             Return objSourceTable
+        Catch ex As UserException
+            Throw
         Catch ex As Exception
             Throw New System.Exception(ex.Message)
         End Try
@@ -536,6 +543,8 @@ Public Class frmInPutDataImp
             End If
             Call StartInput(Me.InputTableName, dbfConnStr)
             Return True
+        Catch ex As UserException
+            Throw
         Catch ex As Exception
             Throw New System.Exception(ex.Message)
         End Try
@@ -573,6 +582,8 @@ Public Class frmInPutDataImp
             Dim objSourceTable As DataTable = Me.InDBAccess.QueryData(SourceCol, "").Tables(0)
 
             Return objSourceTable
+        Catch ex As UserException
+            Throw
         Catch ex As Exception
             Throw New System.Exception(ex.Message)
         End Try

@@ -78,9 +78,9 @@ Public Class frmInputOldVerData
             lvArray = New ArrayList
             If chkDelete.Checked Then
                 gUserInfo.AppInfo(Me, "提示：删除已存在数据……", Nothing)
-                ' Only current rows whose stu_code appears in the file's Student table are
+                ' Only current rows whose stu_code appears in the file's Student or Flow table are
                 ' removed.
-                lvSQL = "DELETE FROM Student WHERE stu_code IN (SELECT stu_code FROM Student IN '" & Replace(txtPath.Text, "'", "''") & "')"
+                lvSQL = "DELETE FROM Student WHERE stu_code IN (SELECT stu_code FROM Student IN '" & Replace(txtPath.Text, "'", "''") & "') OR stu_code IN (SELECT stu_code FROM Flow IN '" & Replace(txtPath.Text, "'", "''") & "')"
                 lvArray.Add(lvSQL)
             End If
             gUserInfo.AppInfo(Me, "提示：插入学生基本信息……", Nothing)
@@ -133,7 +133,7 @@ Public Class frmInputOldVerData
             lvArray = New ArrayList
             If chkDelete.Checked Then
                 gUserInfo.AppInfo(Me, "提示：删除已存在数据……", Nothing)
-                lvSQL = "DELETE FROM ExamAcm WHERE stu_code IN (SELECT stu_code FROM Student IN '" & Replace(txtPath.Text, "'", "''") & "')"
+                lvSQL = "DELETE FROM ExamAcm WHERE stu_code IN (SELECT stu_code FROM Student IN '" & Replace(txtPath.Text, "'", "''") & "') OR stu_code IN (SELECT stu_code FROM Flow IN '" & Replace(txtPath.Text, "'", "''") & "')"
                 lvArray.Add(lvSQL)
             End If
             gUserInfo.AppInfo(Me, "提示：插入成绩信息……", Nothing)
@@ -150,11 +150,11 @@ Public Class frmInputOldVerData
             lvArray.Add(lvSQL)
             cDBAccess.TransactionProcess(lvArray)
 
-            ' These run after the batch and outside it. The first resets ProcessState on every
-            ' student, not only imported ones.
+            ' These run after the batch and outside it. The first gives a state only to students
+            ' that have none.
             lvProcessState = gUserInfo.InitProcessState("0"c)
             lvProcessState = gUserInfo.gCreateState(lvProcessState, "学生信息", "休学状态")
-            lvSQL = "UPDATE Student SET ProcessState='" & gUserInfo.InitProcessState("0"c) & "'"
+            lvSQL = "UPDATE Student SET ProcessState='" & gUserInfo.InitProcessState("0"c) & "' WHERE ProcessState IS NULL OR TRIM(ProcessState)=''"
             cDBAccess.ExeSQL(lvSQL)
             lvSQL = "UPDATE Student SET ProcessState='" & lvProcessState & "' WHERE des_flow_type IN ('转出','流失','休学','免考') OR des_Graduate_Tag IN ('毕业','结业','合格','不合格')"
             cDBAccess.ExeSQL(lvSQL)

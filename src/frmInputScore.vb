@@ -10,7 +10,7 @@ Public Class frmInputScore
     Lib "kernel32.dll" Alias "GetShortPathNameA" _
     (ByVal lpszLongPath As String, _
     ByVal lpszShortPath As String, _
-    ByVal cchBuffer As Long) As Integer
+    ByVal cchBuffer As Integer) As Integer
     Private cDBAccess As DBAccess
     Private ReplaceTable As System.Data.DataTable    '导入后替换数据的部分
     Private InsertTable As System.Data.DataTable    '导入后插入数据的部分

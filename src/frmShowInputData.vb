@@ -178,6 +178,7 @@ Public Class frmShowInputData
                             lvFrm = New frmOutPutData(Me.fgErr, gUserInfo, "错误数据", False)
                             lvFrm.ShowDialog()
                     End Select
+                    If Not lvFrm Is Nothing Then lvFrm.Dispose()
             End Select
         Catch ex As Exception
             gUserInfo.AppInfo(Me, ex.Message, Nothing)

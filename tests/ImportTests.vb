@@ -14,8 +14,8 @@ Public Class ImportTests
     End Class
 
     ' Picks the file through 浏览 (Excel or dBASE), then presses 确定; every dialog is confirmed, the field
-    ' map too unless cancelMap.
-    Private Function Import(ByVal form As Form, ByVal file As String, Optional ByVal beforeSure As Action = Nothing, Optional ByVal cancelMap As Boolean = False) As Seen
+    ' map too unless cancelMap; onResult sees the result screen while it is open.
+    Private Function Import(ByVal form As Form, ByVal file As String, Optional ByVal beforeSure As Action = Nothing, Optional ByVal cancelMap As Boolean = False, Optional ByVal onResult As Action(Of frmShowInputData) = Nothing) As Seen
         Dim seen As New Seen
         CType(Find(form, "radExcel"), RadioButton).Checked = file.EndsWith(".xls")
         CType(Find(form, "radDBF"), RadioButton).Checked = Not file.EndsWith(".xls")
@@ -30,6 +30,7 @@ Public Class ImportTests
                           Dim result As frmShowInputData = CType(d, frmShowInputData)
                           seen.Captions.Add(result.labCaption.Text)
                           seen.ErrorRows.Add(CType(result.fgErr.DataSource, DataTable))
+                          If onResult IsNot Nothing Then onResult(result)
                           result.Close()
                       ElseIf MessageText(d) IsNot Nothing Then
                           seen.Messages.Add(MessageText(d))
@@ -99,10 +100,19 @@ Public Class ImportTests
             {"1234560001", "语文", "88"}, {"", "语文", "70"}, {"1234560002", "数学", "60"}, {"1234560002", "语文", "61"},
             {"1234560003", "", "50"}, {"1234560004", "化学", "40"}, {"1234560099", "数学", "30"})
 
-        Dim seen As Seen = Import(OpenImport(user, "SupExamAcm", "主观成绩信息"), xls)
+        ' The refused rows' export query (kept for the host's dBASE export), run while the result screen is open.
+        Dim export As DataTable = Nothing, failure As Exception = Nothing
+        Dim seen As Seen = Import(OpenImport(user, "SupExamAcm", "主观成绩信息"), xls, onResult:=
+            Sub(r)
+                Dim sql As String = CStr(r.fgErr.Tag)
+                failure = Record.Exception(Sub() export = Query(user, "SELECT * " & sql.Substring(sql.IndexOf("FROM ("))))
+            End Sub)
 
         Assert.Equal("本次导入需要替换数据存在[0]条，插入新数据[1]条，不合法数据存在[6]条", seen.Captions.Single())
         Assert.Equal({"不存在学号", "不存在学籍", "学号重复", "学号重复", "科目不存在", "科目为空"}, Reasons(seen))
+        Assert.Null(failure)
+        Assert.Equal({"学号", "科目", "分数", "错误原因", "备注"}, export.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName))
+        Assert.DoesNotContain("1234560001", export.Rows.Cast(Of DataRow).Select(Function(row) CStr(row("学号"))))
         Assert.Equal({New String() {"1234560001234560101", "12345600012345601", "01", "88"}},
                      Texts(Query(user, "SELECT pkID, pkIDstudent, subject, score FROM SupExamAcm")))
     End Sub
@@ -167,13 +177,15 @@ Public Class ImportTests
         form.btnSure.PerformClick()
         Assert.Equal("请先输入您需要导入的文件路径!", Status(form))
 
-        Assert.StartsWith("警告：DBF格式的文件名称最长不能超过8位", Import(form, WriteDbf(folder, "students1", StudentHeader)).Messages.Single())
+        Assert.Empty(Import(form, WriteDbf(folder, "students1", StudentHeader)).Messages)
+        Assert.Equal("警告：DBF格式的文件名称最长不能超过8位", Status(form))
 
         Import(form, WriteDbf(folder, "stu", StudentHeader, {"1234560001", "张三", "男", "汉族", "2024", "", ""}), cancelMap:=True)
         Assert.Equal("提示：用户取消操作", Status(form))
 
         Dim xls As String = WriteXls(Path.Combine(folder, "stu.xls"), "学生", StudentHeader)
-        Assert.StartsWith("表名称[学生]不存在", Import(form, xls, Sub() WriteXls(xls, "其他", StudentHeader)).Messages.Single())
+        Assert.Empty(Import(form, xls, Sub() WriteXls(xls, "其他", StudentHeader)).Messages)
+        Assert.Equal("表名称[学生]不存在,请重新输入Excel工作区名称", Status(form))
         Assert.Empty(Query(user, "SELECT * FROM Student").Rows)
     End Sub
 

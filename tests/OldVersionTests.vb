@@ -61,6 +61,7 @@ Public Class OldVersionTests
     <Fact>
     Public Sub StudentsAreReplacedWithKeysCodesDescriptionsAndStates()
         AddStudent("x1", "1234560001", "旧名")
+        AddStudent("x3", "1234560003", "旧名")
         Assert.Null(Import(OldFile(), "学籍信息"))
         Assert.Equal({"学籍信息", "成绩信息"}, Form.chkListBox.Items.Cast(Of Object).Select(Function(i) Form.chkListBox.GetItemText(i)))
         Assert.Equal("提示：导入学生基本信息成功", Status(Form))
@@ -75,10 +76,11 @@ Public Class OldVersionTests
         Assert.Equal({"2024-09|病休|0003"}, Rows("SELECT flow_time, Remark, stu_oldcode FROM Student WHERE stu_code = '1234560003'"))
     End Sub
 
-    ' Students here under other keys: the scores take their keys; every student's state is set again.
+    ' Students here under other keys: the scores replace theirs and take their keys; the students keep their
+    ' states, and a paused student's is set again.
     <Fact>
-    Public Sub ScoresGetTheStudentsKeysAndStatesAreSetAgain()
-        User.DBAccess.ExeSQLWithParameters("INSERT INTO ExamAcm(pkID, stu_code, chin_score) VALUES ('x1', '1234560001', 10)")
+    Public Sub ScoresGetTheStudentsKeysAndStatesAreKept()
+        User.DBAccess.ExeSQLWithParameters("INSERT INTO ExamAcm(pkID, stu_code, chin_score) VALUES ('x1', '1234560001', 10), ('x3', '1234560003', 10)")
         For Each row As Object() In {New Object() {"s1", "1234560001", "", "1" & New String("0"c, 19)}, New Object() {"s3", "1234560003", "休学", New String("0"c, 20)}}
             User.DBAccess.ExeSQLWithParameters("INSERT INTO Student(pkID, stu_code, des_flow_type, ProcessState) VALUES (@p0, @p1, @p2, @p3)", row)
         Next
@@ -86,16 +88,17 @@ Public Class OldVersionTests
         Assert.Equal("提示：数据导入成功", Status(Form))
         Assert.Equal({"s1|张三|81", "234512345600020002|李四|82", "s3|王五|83", "234512345600040004|赵六|84"},
                      Rows("SELECT pkID, stu_name, chin_score FROM ExamAcm ORDER BY stu_code, pkID"))
-        Assert.Equal({"s1|0", "s3|1"}, Rows("SELECT pkID, substr(ProcessState, 1, 1) FROM Student ORDER BY pkID"))
+        Assert.Equal({"s1|1", "s3|1"}, Rows("SELECT pkID, substr(ProcessState, 1, 1) FROM Student ORDER BY pkID"))
     End Sub
 
-    ' A student of the file's Flow table already here: the insert fails, and the delete before it is undone.
+    ' A student not in the file holds the key of one of the file's Flow students: the insert fails, and the
+    ' delete before it is undone.
     <Fact>
     Public Sub FailingStatementLeavesNothing()
         AddStudent("x1", "1234560001", "旧名")
-        AddStudent("234512345600030003", "1234560003", "王五")
+        AddStudent("234512345600030003", "1234569999", "王五")
         Assert.Contains("UNIQUE constraint failed: Student.pkID", Import(OldFile(), "学籍信息"))
-        Assert.Equal({"1234560001|旧名", "1234560003|王五"}, Rows("SELECT stu_code, stu_name FROM Student ORDER BY stu_code"))
+        Assert.Equal({"1234560001|旧名", "1234569999|王五"}, Rows("SELECT stu_code, stu_name FROM Student ORDER BY stu_code"))
         Assert.True(Form.btnSure.Enabled)
     End Sub
 
