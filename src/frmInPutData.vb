@@ -143,7 +143,7 @@ Public Class frmInPutData
                 Input_Stu_Name = ""
 
 
-                CheckFileds(InputTable)
+                CheckFields(InputTable)
 
                 gUserInfo.AppInfo(Me, "数据表对应字段设置……", Nothing)
                 FilesCompare = New frmFilesCompare(Me, InputTable, FilesTable)
@@ -247,7 +247,7 @@ Public Class frmInPutData
             Throw New Exception(ex.Message)
         End Try
     End Function
-    Private Function CheckFileds(ByVal SourceTable As DataTable) As Boolean
+    Private Function CheckFields(ByVal SourceTable As DataTable) As Boolean
         Dim ds As New DataSet
         gUserInfo.AppInfo(Me, "检查数据表字段对应是否一致……", Nothing)
         Try
@@ -340,7 +340,7 @@ Public Class frmInPutData
                 End If
                 Try
                     '1)查询操作为NULL的情况，存到临时表中
-                    Dim InRepeateddStuCode As String = ""
+                    Dim InRepeatedStuCode As String = ""
                     Sqltmp = _
                         "SELECT " & Mid(ResultExpTmp, 2, Len(ResultExpTmp)) & ",'不存在学号' AS 错误原因 " & _
                                 "FROM " & sTempTableName & " WHERE " & ResultExplain & " IS NULL OR TRIM(" & ResultExplain & ")=''"
@@ -356,25 +356,25 @@ Public Class frmInPutData
                         " FROM " & sTempTableName & _
                         " GROUP BY " & ResultExplain & _
                         " HAVING COUNT(" & ResultExplain & ")>1"
-                    Dim RepeateddDt As DataTable
-                    RepeateddDt = InDBAccess.QueryData(Sqltmp, "").Tables(0)
-                    If RepeateddDt.Rows.Count > 0 Then
-                        For Each tmpRecord In RepeateddDt.Rows
-                            If InRepeateddStuCode = "" Then
-                                InRepeateddStuCode = "'" & Replace(CStr(CommonFunction.CheckNull(tmpRecord("StuCode"), True, True)), "'", "''") & "'"
+                    Dim RepeatedDt As DataTable
+                    RepeatedDt = InDBAccess.QueryData(Sqltmp, "").Tables(0)
+                    If RepeatedDt.Rows.Count > 0 Then
+                        For Each tmpRecord In RepeatedDt.Rows
+                            If InRepeatedStuCode = "" Then
+                                InRepeatedStuCode = "'" & Replace(CStr(CommonFunction.CheckNull(tmpRecord("StuCode"), True, True)), "'", "''") & "'"
                             Else
-                                InRepeateddStuCode = InRepeateddStuCode & ",'" & Replace(CStr(CommonFunction.CheckNull(tmpRecord("StuCode"), True, True)), "'", "''") & "'"
+                                InRepeatedStuCode = InRepeatedStuCode & ",'" & Replace(CStr(CommonFunction.CheckNull(tmpRecord("StuCode"), True, True)), "'", "''") & "'"
                             End If
                         Next
                     End If
-                    If InRepeateddStuCode <> "" Then
+                    If InRepeatedStuCode <> "" Then
                         Sqltmp = _
                             "SELECT " & Mid(ResultExpTmp, 2, Len(ResultExpTmp)) & ",'学号重复' AS 错误原因 " & _
                                     "FROM " & sTempTableName & _
-                                    " WHERE TRIM(" & ResultExplain & ") IN (" & InRepeateddStuCode & ")"
+                                    " WHERE TRIM(" & ResultExplain & ") IN (" & InRepeatedStuCode & ")"
 
-                        RepeateddDt = InDBAccess.QueryData(Sqltmp, "").Tables(0)
-                        For Each tmpRecord In RepeateddDt.Rows
+                        RepeatedDt = InDBAccess.QueryData(Sqltmp, "").Tables(0)
+                        For Each tmpRecord In RepeatedDt.Rows
                             tmpRow = tmpErrTable.NewRow
                             For j As Integer = 0 To ResultSub - 1
                                 tmpRow.Item(j) = tmpRecord.Item(j)
@@ -383,7 +383,7 @@ Public Class frmInPutData
                             tmpErrTable.Rows.Add(tmpRow)
                         Next
                         Sqltmp = "DELETE FROM " & sTempTableName & _
-                                   " WHERE TRIM(" & ResultExplain & ") IN (" & InRepeateddStuCode & ")"
+                                   " WHERE TRIM(" & ResultExplain & ") IN (" & InRepeatedStuCode & ")"
                         InDBAccess.ExeSQL(Sqltmp)
                     End If
 
@@ -393,8 +393,8 @@ Public Class frmInPutData
                             "SELECT " & Mid(ResultExpTmp, 2, Len(ResultExpTmp)) & ",'科目为空' AS 错误原因 " & _
                                         "FROM " & sTempTableName & _
                                         " WHERE " & DescSubject & " IS NULL OR TRIM(" & DescSubject & ")=''"
-                        RepeateddDt = InDBAccess.QueryData(Sqltmp, "").Tables(0)
-                        For Each tmpRecord In RepeateddDt.Rows
+                        RepeatedDt = InDBAccess.QueryData(Sqltmp, "").Tables(0)
+                        For Each tmpRecord In RepeatedDt.Rows
                             tmpRow = tmpErrTable.NewRow
 
                             For j As Integer = 0 To ResultSub - 1
@@ -415,8 +415,8 @@ Public Class frmInPutData
                             "SELECT " & Mid(ResultExpTmp, 2, Len(ResultExpTmp)) & ",'科目不存在' AS 错误原因,S.dm " & _
                                         "FROM " & sTempTableName & " LEFT JOIN C_Subject S ON TRIM(" & sTempTableName & "." & DescSubject & ")=TRIM(S.ms)" & _
                                         " WHERE S.dm IS NULL"
-                        RepeateddDt = InDBAccess.QueryData(Sqltmp, "").Tables(0)
-                        For Each tmpRecord In RepeateddDt.Rows
+                        RepeatedDt = InDBAccess.QueryData(Sqltmp, "").Tables(0)
+                        For Each tmpRecord In RepeatedDt.Rows
                             tmpRow = tmpErrTable.NewRow
 
                             For j As Integer = 0 To ResultSub - 1
@@ -425,9 +425,9 @@ Public Class frmInPutData
                             tmpRow.Item(ResultSub) = tmpRecord.Item(ResultSub)
                             tmpErrTable.Rows.Add(tmpRow)
                         Next
-                        If RepeateddDt.Rows.Count > 0 Then
+                        If RepeatedDt.Rows.Count > 0 Then
 
-                            For Each tmpRecord In RepeateddDt.Rows
+                            For Each tmpRecord In RepeatedDt.Rows
                                 If InSubjectCode = "" Then
                                     InSubjectCode = "'" & Replace(CStr(CommonFunction.CheckNull(tmpRecord.Item(ResultExplain), True, True)), "'", "''") & "'"
                                 Else
@@ -448,8 +448,8 @@ Public Class frmInPutData
                             "SELECT " & Mid(ResultExpTmp, 2, Len(ResultExpTmp)) & ",'不存在学籍' AS 错误原因,S.stu_code " & _
                                         "FROM " & sTempTableName & " LEFT JOIN Student S ON TRIM(" & sTempTableName & "." & ResultExplain & ")=S.stu_code" & _
                                         " WHERE S.stu_code IS NULL"
-                        RepeateddDt = InDBAccess.QueryData(Sqltmp, "").Tables(0)
-                        For Each tmpRecord In RepeateddDt.Rows
+                        RepeatedDt = InDBAccess.QueryData(Sqltmp, "").Tables(0)
+                        For Each tmpRecord In RepeatedDt.Rows
                             tmpRow = tmpErrTable.NewRow
 
                             For j As Integer = 0 To ResultSub - 1
@@ -459,9 +459,9 @@ Public Class frmInPutData
                             tmpErrTable.Rows.Add(tmpRow)
                         Next
 
-                        If RepeateddDt.Rows.Count > 0 Then
+                        If RepeatedDt.Rows.Count > 0 Then
 
-                            For Each tmpRecord In RepeateddDt.Rows
+                            For Each tmpRecord In RepeatedDt.Rows
                                 If InStuCode = "" Then
                                     InStuCode = "'" & Replace(CStr(CommonFunction.CheckNull(tmpRecord.Item(ResultExplain), True, True)), "'", "''") & "'"
                                 Else
@@ -489,11 +489,11 @@ Public Class frmInPutData
                         "SELECT " & Mid(ResultExpTmp, 2, Len(ResultExpTmp)) & ",'不存在学号' AS 错误原因,'' AS 备注 " & _
                                 "FROM " & sTempTableName & _
                                 " WHERE " & ResultExplain & " IS NULL OR TRIM(" & ResultExplain & ")=''"
-                    If InRepeateddStuCode <> "" Then
+                    If InRepeatedStuCode <> "" Then
                         Sqltmp = Sqltmp & " UNION " & _
                             " SELECT " & Mid(ResultExpTmp, 2, Len(ResultExpTmp)) & ",'学号重复' AS 错误原因,'' AS 备注 " & _
                                     "FROM " & sTempTableName & _
-                                    " WHERE TRIM(" & ResultExplain & ") IN (" & InRepeateddStuCode & ")"
+                                    " WHERE TRIM(" & ResultExplain & ") IN (" & InRepeatedStuCode & ")"
                     End If
                     If DescSubject <> "" Then
                         Sqltmp = Sqltmp & " UNION " & _
@@ -878,7 +878,7 @@ Public Class frmInPutData
                 Input_Stu_Name = ""
 
 
-                CheckFileds(InputTable)
+                CheckFields(InputTable)
 
                 gUserInfo.AppInfo(Me, "数据表对应字段设置……", Nothing)
                 FilesCompare = New frmFilesCompare(Me, InputTable, FilesTable)

@@ -134,22 +134,22 @@ Public Class frmInPutDataImp
             modPublic.gUserInfo.AppInfo(Me, "开始导入数据……", Nothing)
             Dim FilePath As String = CreateConnStr(False)
             ConnStr = ""
-            Dim ExeclStr As String
+            Dim ExcelStr As String
             If Not InOtherDataBase Then
-                ExeclStr = "EXCEL 8.0;"
+                ExcelStr = "EXCEL 8.0;"
                 InputTableName = Me.cboSheetName.Text
-                ExeclStr = "'" & FilePath & "' '" & ExeclStr & ConnStr & "'"
+                ExcelStr = "'" & FilePath & "' '" & ExcelStr & ConnStr & "'"
             Else
-                ExeclStr = ""
-                ExeclStr = "'" & FilePath & "'"
+                ExcelStr = ""
+                ExcelStr = "'" & FilePath & "'"
             End If
 
-            Dim objSourceTable As DataTable = CheckTableExist(InDBAccess, InputTableName, ExeclStr)
+            Dim objSourceTable As DataTable = CheckTableExist(InDBAccess, InputTableName, ExcelStr)
             If objSourceTable Is Nothing Then Exit Function
 
             modPublic.Input_Stu_Code = ""
             modPublic.Input_Stu_Name = ""
-            CheckFileds(objSourceTable)
+            CheckFields(objSourceTable)
 
             modPublic.gUserInfo.AppInfo(Me, "数据表对应字段设置……", Nothing)
             Dim objCompareForm As New frmFilesCompare(Me, objSourceTable, Me.FilesTable)
@@ -188,7 +188,7 @@ Public Class frmInPutDataImp
                 SourceCol = " UPDATE " & Me.sTempTableName & " SET " & modPublic.Input_Stu_Name.Trim & " = LEFT(" & modPublic.Input_Stu_Name & ",1) + '  '+ RIGHT(" & modPublic.Input_Stu_Name & ",1) " & " WHERE LEN(" & modPublic.Input_Stu_Name & ") = 2 "
                 Me.InDBAccess.ExeSQL(SourceCol)
             End If
-            Call StartInput(Me.InputTableName, ExeclStr)
+            Call StartInput(Me.InputTableName, ExcelStr)
             Return True
         Catch ex As UserException
             Throw
@@ -236,13 +236,13 @@ Public Class frmInPutDataImp
         End Try
     End Function
 
-    Private Function CheckFileds(ByVal SourceTable As DataTable) As Boolean
-        Dim dsFileds As New DataSet
+    Private Function CheckFields(ByVal SourceTable As DataTable) As Boolean
+        Dim dsFields As New DataSet
         modPublic.gUserInfo.AppInfo(Me, "检查数据表字段对应是否一致……", Nothing)
         Try
             If Me.New_Code = False Then
-                dsFileds.ReadXml(Me.FilePath)
-                Me.FilesTable = dsFileds.Tables(Me.DBTableName)
+                dsFields.ReadXml(Me.FilePath)
+                Me.FilesTable = dsFields.Tables(Me.DBTableName)
             End If
 
             For Each objColumn As DataColumn In Me.FilesTable.Columns
@@ -258,7 +258,7 @@ Public Class frmInPutDataImp
 
     Private Function StartInput(ByVal SourceTableName As String, ByVal strInConn As String)
 
-        Dim dsFileds As New DataSet
+        Dim dsFields As New DataSet
         Dim SourceCol, TargetCol, SelectTargetCol, GuidFieldName, OnCompare, PkidField, TmpPkID As String
         Dim strSql As String
         Dim objColumn As DataColumn
@@ -273,16 +273,16 @@ Public Class frmInPutDataImp
         SelectTargetCol = ""
 
         Try
-            dsFileds.ReadXml(Me.FilePath)
+            dsFields.ReadXml(Me.FilePath)
 
 
             If Me.New_Code = False Then
-                objSourceMap = dsFileds.Tables(Me.DBTableName)
+                objSourceMap = dsFields.Tables(Me.DBTableName)
             Else
                 objSourceMap = FilesTable
             End If
 
-            Dim objReplace As DataTable = dsFileds.Tables("代码描述对照")
+            Dim objReplace As DataTable = dsFields.Tables("代码描述对照")
             For Each objColumn In objSourceMap.Columns
                 If CommonFunction.CheckNull(objSourceMap.Rows(0).Item(objColumn), "字符") <> "" And UCase(CommonFunction.CheckNull(objSourceMap.Rows(0).Item(objColumn), "字符")) <> "PKID" Then
                     updateClause_fm = updateClause_fm & "," & Me.DBTableName & "." & objColumn.ColumnName & "=TRIM(" & Me.sTempTableName & "." & CommonFunction.CheckNull(objSourceMap.Rows(0).Item(objColumn), "字符") & ")"
@@ -502,7 +502,7 @@ Public Class frmInPutDataImp
 
             modPublic.Input_Stu_Code = ""
             modPublic.Input_Stu_Name = ""
-            CheckFileds(objSourceTable)
+            CheckFields(objSourceTable)
 
             modPublic.gUserInfo.AppInfo(Me, "数据表对应字段设置……", Nothing)
             Dim objCompareForm As New frmFilesCompare(Me, objSourceTable, Me.FilesTable)

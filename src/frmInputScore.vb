@@ -110,7 +110,7 @@ Public Class frmInputScore
         gUserInfo.AppInfo(Me, strMessage)
     End Sub
 
-    Private Sub IOSocre()
+    Private Sub IOScore()
         Try
             Dim BufferString As String = Space(256)
             Dim i As Integer
@@ -217,7 +217,7 @@ Public Class frmInputScore
                     End If
                 End If
             Next
-            IOSocre()
+            IOScore()
 
         Catch ex As Exception
             SendFace(ex.Message)

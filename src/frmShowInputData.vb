@@ -57,7 +57,7 @@ Public Class frmShowInputData
 #End Region
 
 #Region "重新加载表头信息以及数据"
-    Private Sub LaodData()
+    Private Sub LoadData()
         Try
             ' The view decides the mode. Without it, all three tables must be set and belong to a
             ' DataSet, since DataSet.DataSetName is read for the Tag. If either is missing, the
@@ -192,7 +192,7 @@ Public Class frmShowInputData
             ' The toolbar is created before the data loads, and both failures are reported through
             ' AppInfo.
             gUserInfo.gCreateBar(Me, "标准", False)
-            LaodData()
+            LoadData()
         Catch ex As Exception
             gUserInfo.AppInfo(Me, ex.Message, Nothing)
         End Try
