@@ -70,16 +70,16 @@ Public Class frmInPutData
     End Sub
     Private Function CreateConnStr(Optional ByVal blDBF As Boolean = False) As String
         Try
-            Dim ConnStr As String
-            ConnStr = txtPath.Text
+            Dim strPath As String
+            strPath = txtPath.Text
             Dim iDex As Integer = 0
 
             If blDBF = True Then
-                iDex = ConnStr.LastIndexOf(IO.Path.DirectorySeparatorChar)
-                DbfFileName = Mid(ConnStr, iDex + 2, Len(ConnStr) - iDex - 1)
-                Return Microsoft.VisualBasic.Left(ConnStr, iDex + 1)
+                iDex = strPath.LastIndexOf(IO.Path.DirectorySeparatorChar)
+                DbfFileName = Mid(strPath, iDex + 2, Len(strPath) - iDex - 1)
+                Return Microsoft.VisualBasic.Left(strPath, iDex + 1)
             Else
-                Return ConnStr
+                Return strPath
             End If
 
         Catch ex As Exception
@@ -268,64 +268,64 @@ Public Class frmInPutData
         End Try
     End Function
     Private Function StartInput(ByVal SourceTableName As String, ByVal strInConn As String) As Object
-        Dim DataFields As String
+        Dim TargetCol As String
         Dim settingFields As String
-        Dim OldImportdt As DataTable
+        Dim objSourceMap As DataTable
         Dim ResultSub As Integer
-        Dim Sqltmp, Sqltmp0 As String
-        Dim tmpds As New DataSet
-        Dim Conditions As String = ""
-        Dim DataConditions As String = ""
-        Dim ResultExplain As String = ""
-        Dim ResultExpTmp As String = ""
+        Dim Sqltmp, PkidField As String
+        Dim dsFields As New DataSet
+        Dim SourceCol As String = ""
+        Dim UpdateClause As String = ""
+        Dim StuCodeField As String = ""
+        Dim SelectTargetCol As String = ""
         Dim DescSubjectID As String = ""
         Dim DescSubject As String = ""
-        Dim SubjectCondition As String = ""
-        Dim SubjectTableName As DataTable
+        Dim OnCompare As String = ""
+        Dim CodeDescTable As DataTable
         Dim tmpRecord As DataRow
         Dim tmpRow As DataRow
 
         Try
-            tmpds.ReadXml(FilePath)
+            dsFields.ReadXml(FilePath)
 
             If Not New_Code Then
-                OldImportdt = tmpds.Tables(DBTableName)
+                objSourceMap = dsFields.Tables(DBTableName)
             Else
-                OldImportdt = FilesTable
+                objSourceMap = FilesTable
             End If
-            SubjectTableName = tmpds.Tables("代码描述对照")
+            CodeDescTable = dsFields.Tables("代码描述对照")
             Dim blHasRegName As Boolean = False
 
             ResultSub = 0
 
 
-            For Each tmpColumn As DataColumn In OldImportdt.Columns
-                If CommonFunction.CheckNull(OldImportdt.Rows(0).Item(tmpColumn), "字符") <> "" And UCase(CommonFunction.CheckNull(OldImportdt.Rows(0).Item(tmpColumn), "字符")) <> "PKID" Then
-                    settingFields = DBTableName & "." & tmpColumn.ColumnName & "=TRIM(" & sTempTableName & "." & CommonFunction.CheckNull(OldImportdt.Rows(0).Item(tmpColumn), "字符") & ")"
-                    DataConditions = DataConditions & "," & settingFields
+            For Each tmpColumn As DataColumn In objSourceMap.Columns
+                If CommonFunction.CheckNull(objSourceMap.Rows(0).Item(tmpColumn), "字符") <> "" And UCase(CommonFunction.CheckNull(objSourceMap.Rows(0).Item(tmpColumn), "字符")) <> "PKID" Then
+                    settingFields = DBTableName & "." & tmpColumn.ColumnName & "=TRIM(" & sTempTableName & "." & CommonFunction.CheckNull(objSourceMap.Rows(0).Item(tmpColumn), "字符") & ")"
+                    UpdateClause = UpdateClause & "," & settingFields
                     ResultSub = ResultSub + 1
 
                     If CommonFunction.CheckNull(tmpColumn.ColumnName, True, True) = "stu_name" Then
                         blHasRegName = True
                     End If
-                    DataFields = DataFields & "," & tmpColumn.ColumnName
-                    Conditions = Conditions & _
-                        ",trim(" & sTempTableName & "." & CommonFunction.CheckNull(OldImportdt.Rows(0).Item(tmpColumn), "字符") & ") AS " & tmpColumn.ColumnName
-                    ResultExpTmp = ResultExpTmp & _
-                        ",trim(" & sTempTableName & "." & CommonFunction.CheckNull(OldImportdt.Rows(0).Item(tmpColumn), "字符") & ") AS " & CommonFunction.CheckNull(OldImportdt.Rows(0).Item(tmpColumn), "字符")
+                    TargetCol = TargetCol & "," & tmpColumn.ColumnName
+                    SourceCol = SourceCol & _
+                        ",trim(" & sTempTableName & "." & CommonFunction.CheckNull(objSourceMap.Rows(0).Item(tmpColumn), "字符") & ") AS " & tmpColumn.ColumnName
+                    SelectTargetCol = SelectTargetCol & _
+                        ",trim(" & sTempTableName & "." & CommonFunction.CheckNull(objSourceMap.Rows(0).Item(tmpColumn), "字符") & ") AS " & CommonFunction.CheckNull(objSourceMap.Rows(0).Item(tmpColumn), "字符")
                     If LCase(tmpColumn.ColumnName) = "stu_code" Then
-                        SubjectCondition = DBTableName & "." & tmpColumn.ColumnName & "=TRIM(" & sTempTableName & "." & CommonFunction.CheckNull(OldImportdt.Rows(0).Item(tmpColumn), "字符") & ")"
+                        OnCompare = DBTableName & "." & tmpColumn.ColumnName & "=TRIM(" & sTempTableName & "." & CommonFunction.CheckNull(objSourceMap.Rows(0).Item(tmpColumn), "字符") & ")"
 
-                        Sqltmp = "ALTER TABLE " & sTempTableName & " ALTER COLUMN " & CommonFunction.CheckNull(OldImportdt.Rows(0).Item(tmpColumn), "字符") & " Char(30) "
+                        Sqltmp = "ALTER TABLE " & sTempTableName & " ALTER COLUMN " & CommonFunction.CheckNull(objSourceMap.Rows(0).Item(tmpColumn), "字符") & " Char(30) "
                         Try
                             InDBAccess.ExeSQL(Sqltmp)
                         Catch
                         End Try
-                        ResultExplain = CommonFunction.CheckNull(OldImportdt.Rows(0).Item(tmpColumn), "字符")
+                        StuCodeField = CommonFunction.CheckNull(objSourceMap.Rows(0).Item(tmpColumn), "字符")
                     End If
                     If LCase(tmpColumn.ColumnName) = "des_subject" Then
-                        SubjectCondition = SubjectCondition & " AND " & DBTableName & "." & tmpColumn.ColumnName & "=TRIM(" & sTempTableName & "." & CommonFunction.CheckNull(OldImportdt.Rows(0).Item(tmpColumn), "字符") & ")"
-                        DescSubject = CommonFunction.CheckNull(OldImportdt.Rows(0).Item(tmpColumn), "字符")
+                        OnCompare = OnCompare & " AND " & DBTableName & "." & tmpColumn.ColumnName & "=TRIM(" & sTempTableName & "." & CommonFunction.CheckNull(objSourceMap.Rows(0).Item(tmpColumn), "字符") & ")"
+                        DescSubject = CommonFunction.CheckNull(objSourceMap.Rows(0).Item(tmpColumn), "字符")
                     End If
                 End If
             Next
@@ -342,20 +342,20 @@ Public Class frmInPutData
                     '1)查询操作为NULL的情况，存到临时表中
                     Dim InRepeatedStuCode As String = ""
                     Sqltmp = _
-                        "SELECT " & Mid(ResultExpTmp, 2, Len(ResultExpTmp)) & ",'不存在学号' AS 错误原因 " & _
-                                "FROM " & sTempTableName & " WHERE " & ResultExplain & " IS NULL OR TRIM(" & ResultExplain & ")=''"
+                        "SELECT " & Mid(SelectTargetCol, 2, Len(SelectTargetCol)) & ",'不存在学号' AS 错误原因 " & _
+                                "FROM " & sTempTableName & " WHERE " & StuCodeField & " IS NULL OR TRIM(" & StuCodeField & ")=''"
                     Dim tmpErrTable As DataTable
                     tmpErrTable = InDBAccess.QueryData(Sqltmp, "").Tables(0)
                     If cFunName <> "学生信息" Then
                         ErrTable = tmpErrTable
                     End If
-                    Sqltmp = "DELETE FROM " & sTempTableName & " WHERE " & ResultExplain & " IS NULL OR TRIM(" & ResultExplain & ")=''"
+                    Sqltmp = "DELETE FROM " & sTempTableName & " WHERE " & StuCodeField & " IS NULL OR TRIM(" & StuCodeField & ")=''"
                     InDBAccess.ExeSQL(Sqltmp)
                     '2)查询出重复的学号，导入表中
-                    Sqltmp = "SELECT COUNT(" & ResultExplain & ") AS ICount," & ResultExplain & " AS StuCode " & _
+                    Sqltmp = "SELECT COUNT(" & StuCodeField & ") AS ICount," & StuCodeField & " AS StuCode " & _
                         " FROM " & sTempTableName & _
-                        " GROUP BY " & ResultExplain & _
-                        " HAVING COUNT(" & ResultExplain & ")>1"
+                        " GROUP BY " & StuCodeField & _
+                        " HAVING COUNT(" & StuCodeField & ")>1"
                     Dim RepeatedDt As DataTable
                     RepeatedDt = InDBAccess.QueryData(Sqltmp, "").Tables(0)
                     If RepeatedDt.Rows.Count > 0 Then
@@ -369,9 +369,9 @@ Public Class frmInPutData
                     End If
                     If InRepeatedStuCode <> "" Then
                         Sqltmp = _
-                            "SELECT " & Mid(ResultExpTmp, 2, Len(ResultExpTmp)) & ",'学号重复' AS 错误原因 " & _
+                            "SELECT " & Mid(SelectTargetCol, 2, Len(SelectTargetCol)) & ",'学号重复' AS 错误原因 " & _
                                     "FROM " & sTempTableName & _
-                                    " WHERE TRIM(" & ResultExplain & ") IN (" & InRepeatedStuCode & ")"
+                                    " WHERE TRIM(" & StuCodeField & ") IN (" & InRepeatedStuCode & ")"
 
                         RepeatedDt = InDBAccess.QueryData(Sqltmp, "").Tables(0)
                         For Each tmpRecord In RepeatedDt.Rows
@@ -383,14 +383,14 @@ Public Class frmInPutData
                             tmpErrTable.Rows.Add(tmpRow)
                         Next
                         Sqltmp = "DELETE FROM " & sTempTableName & _
-                                   " WHERE TRIM(" & ResultExplain & ") IN (" & InRepeatedStuCode & ")"
+                                   " WHERE TRIM(" & StuCodeField & ") IN (" & InRepeatedStuCode & ")"
                         InDBAccess.ExeSQL(Sqltmp)
                     End If
 
                     '3) 查询出科目为空的情况，导入表中
                     If DescSubject <> "" Then
                         Sqltmp = _
-                            "SELECT " & Mid(ResultExpTmp, 2, Len(ResultExpTmp)) & ",'科目为空' AS 错误原因 " & _
+                            "SELECT " & Mid(SelectTargetCol, 2, Len(SelectTargetCol)) & ",'科目为空' AS 错误原因 " & _
                                         "FROM " & sTempTableName & _
                                         " WHERE " & DescSubject & " IS NULL OR TRIM(" & DescSubject & ")=''"
                         RepeatedDt = InDBAccess.QueryData(Sqltmp, "").Tables(0)
@@ -412,7 +412,7 @@ Public Class frmInPutData
                     Dim InSubjectCode As String = ""
                     If DescSubject <> "" Then
                         Sqltmp = _
-                            "SELECT " & Mid(ResultExpTmp, 2, Len(ResultExpTmp)) & ",'科目不存在' AS 错误原因,S.dm " & _
+                            "SELECT " & Mid(SelectTargetCol, 2, Len(SelectTargetCol)) & ",'科目不存在' AS 错误原因,S.dm " & _
                                         "FROM " & sTempTableName & " LEFT JOIN C_Subject S ON TRIM(" & sTempTableName & "." & DescSubject & ")=TRIM(S.ms)" & _
                                         " WHERE S.dm IS NULL"
                         RepeatedDt = InDBAccess.QueryData(Sqltmp, "").Tables(0)
@@ -429,14 +429,14 @@ Public Class frmInPutData
 
                             For Each tmpRecord In RepeatedDt.Rows
                                 If InSubjectCode = "" Then
-                                    InSubjectCode = "'" & Replace(CStr(CommonFunction.CheckNull(tmpRecord.Item(ResultExplain), True, True)), "'", "''") & "'"
+                                    InSubjectCode = "'" & Replace(CStr(CommonFunction.CheckNull(tmpRecord.Item(StuCodeField), True, True)), "'", "''") & "'"
                                 Else
-                                    InSubjectCode = InSubjectCode & ",'" & Replace(CStr(CommonFunction.CheckNull(tmpRecord.Item(ResultExplain), True, True)), "'", "''") & "'"
+                                    InSubjectCode = InSubjectCode & ",'" & Replace(CStr(CommonFunction.CheckNull(tmpRecord.Item(StuCodeField), True, True)), "'", "''") & "'"
                                 End If
                             Next
 
                             Sqltmp = "DELETE FROM " & sTempTableName & _
-                                                   " WHERE TRIM(" & ResultExplain & ") IN (" & InSubjectCode & ")"
+                                                   " WHERE TRIM(" & StuCodeField & ") IN (" & InSubjectCode & ")"
                             InDBAccess.ExeSQL(Sqltmp)
                         End If
                     End If
@@ -445,8 +445,8 @@ Public Class frmInPutData
                     Dim InStuCode As String = ""
                     If cFunName <> "学生信息" Then
                         Sqltmp = _
-                            "SELECT " & Mid(ResultExpTmp, 2, Len(ResultExpTmp)) & ",'不存在学籍' AS 错误原因,S.stu_code " & _
-                                        "FROM " & sTempTableName & " LEFT JOIN Student S ON TRIM(" & sTempTableName & "." & ResultExplain & ")=S.stu_code" & _
+                            "SELECT " & Mid(SelectTargetCol, 2, Len(SelectTargetCol)) & ",'不存在学籍' AS 错误原因,S.stu_code " & _
+                                        "FROM " & sTempTableName & " LEFT JOIN Student S ON TRIM(" & sTempTableName & "." & StuCodeField & ")=S.stu_code" & _
                                         " WHERE S.stu_code IS NULL"
                         RepeatedDt = InDBAccess.QueryData(Sqltmp, "").Tables(0)
                         For Each tmpRecord In RepeatedDt.Rows
@@ -463,14 +463,14 @@ Public Class frmInPutData
 
                             For Each tmpRecord In RepeatedDt.Rows
                                 If InStuCode = "" Then
-                                    InStuCode = "'" & Replace(CStr(CommonFunction.CheckNull(tmpRecord.Item(ResultExplain), True, True)), "'", "''") & "'"
+                                    InStuCode = "'" & Replace(CStr(CommonFunction.CheckNull(tmpRecord.Item(StuCodeField), True, True)), "'", "''") & "'"
                                 Else
-                                    InStuCode = InStuCode & ",'" & Replace(CStr(CommonFunction.CheckNull(tmpRecord.Item(ResultExplain), True, True)), "'", "''") & "'"
+                                    InStuCode = InStuCode & ",'" & Replace(CStr(CommonFunction.CheckNull(tmpRecord.Item(StuCodeField), True, True)), "'", "''") & "'"
                                 End If
                             Next
 
                             Sqltmp = "DELETE FROM " & sTempTableName & _
-                                                   " WHERE TRIM(" & ResultExplain & ") IN (" & InStuCode & ")"
+                                                   " WHERE TRIM(" & StuCodeField & ") IN (" & InStuCode & ")"
                             InDBAccess.ExeSQL(Sqltmp)
                         End If
                     End If
@@ -486,59 +486,59 @@ Public Class frmInPutData
 
                     '6) 查询筛选后的符合条件的数据
                     Sqltmp = _
-                        "SELECT " & Mid(ResultExpTmp, 2, Len(ResultExpTmp)) & ",'不存在学号' AS 错误原因,'' AS 备注 " & _
+                        "SELECT " & Mid(SelectTargetCol, 2, Len(SelectTargetCol)) & ",'不存在学号' AS 错误原因,'' AS 备注 " & _
                                 "FROM " & sTempTableName & _
-                                " WHERE " & ResultExplain & " IS NULL OR TRIM(" & ResultExplain & ")=''"
+                                " WHERE " & StuCodeField & " IS NULL OR TRIM(" & StuCodeField & ")=''"
                     If InRepeatedStuCode <> "" Then
                         Sqltmp = Sqltmp & " UNION " & _
-                            " SELECT " & Mid(ResultExpTmp, 2, Len(ResultExpTmp)) & ",'学号重复' AS 错误原因,'' AS 备注 " & _
+                            " SELECT " & Mid(SelectTargetCol, 2, Len(SelectTargetCol)) & ",'学号重复' AS 错误原因,'' AS 备注 " & _
                                     "FROM " & sTempTableName & _
-                                    " WHERE TRIM(" & ResultExplain & ") IN (" & InRepeatedStuCode & ")"
+                                    " WHERE TRIM(" & StuCodeField & ") IN (" & InRepeatedStuCode & ")"
                     End If
                     If DescSubject <> "" Then
                         Sqltmp = Sqltmp & " UNION " & _
-                            " SELECT " & Mid(ResultExpTmp, 2, Len(ResultExpTmp)) & ",'科目为空' AS 错误原因,'' AS 备注 " & _
+                            " SELECT " & Mid(SelectTargetCol, 2, Len(SelectTargetCol)) & ",'科目为空' AS 错误原因,'' AS 备注 " & _
                                         "FROM " & sTempTableName & _
                                         " WHERE " & DescSubject & " IS NULL OR TRIM(" & DescSubject & ")=''"
                         If InSubjectCode <> "" Then
                             Sqltmp = Sqltmp & " UNION " & _
-                                " SELECT " & Mid(ResultExpTmp, 2, Len(ResultExpTmp)) & ",'科目不存在' AS 错误原因,'' AS 备注 " & _
+                                " SELECT " & Mid(SelectTargetCol, 2, Len(SelectTargetCol)) & ",'科目不存在' AS 错误原因,'' AS 备注 " & _
                                             "FROM " & sTempTableName & _
-                                            " WHERE TRIM(" & ResultExplain & ") IN (" & InSubjectCode & ")"
+                                            " WHERE TRIM(" & StuCodeField & ") IN (" & InSubjectCode & ")"
                         End If
                     End If
                     If cFunName <> "学生信息" And InStuCode <> "" Then
                         Sqltmp = Sqltmp & " UNION " & _
-                            " SELECT " & Mid(ResultExpTmp, 2, Len(ResultExpTmp)) & ",'不存在学籍' AS 错误原因,'' AS 备注 " & _
+                            " SELECT " & Mid(SelectTargetCol, 2, Len(SelectTargetCol)) & ",'不存在学籍' AS 错误原因,'' AS 备注 " & _
                                         "FROM " & sTempTableName & _
-                                        " WHERE TRIM(" & ResultExplain & ") IN (" & InStuCode & ")"
+                                        " WHERE TRIM(" & StuCodeField & ") IN (" & InStuCode & ")"
                     End If
                     Sqltmp = "SELECT *  INTO [Sheet1.DBF] IN 'C:\WINDOWS\Temp' 'dBASE IV;'  FROM (" & Sqltmp & ") A1"
                     ErrTable.DataSet.DataSetName = Sqltmp
 
                     '7)查询将被替代的数据
-                    Sqltmp = "SELECT " & Mid(ResultExpTmp, 2, Len(ResultExpTmp)) & _
-                        ",'" & oprExplain & "' AS 操作说明 FROM " & sTempTableName & "," & DBTableName & " WHERE " & SubjectCondition
+                    Sqltmp = "SELECT " & Mid(SelectTargetCol, 2, Len(SelectTargetCol)) & _
+                        ",'" & oprExplain & "' AS 操作说明 FROM " & sTempTableName & "," & DBTableName & " WHERE " & OnCompare
                     ReplaceTable = InDBAccess.QueryData(Sqltmp, "").Tables(0)
 
-                    Sqltmp = "SELECT " & Mid(ResultExpTmp, 2, Len(ResultExpTmp)) & _
+                    Sqltmp = "SELECT " & Mid(SelectTargetCol, 2, Len(SelectTargetCol)) & _
                         ",'" & oprExplain & "'" & _
-                        " AS 操作说明 INTO [Sheet1.DBF] IN 'C:\WINDOWS\Temp' 'dBASE IV;'  FROM " & sTempTableName & "," & DBTableName & " WHERE " & SubjectCondition
+                        " AS 操作说明 INTO [Sheet1.DBF] IN 'C:\WINDOWS\Temp' 'dBASE IV;'  FROM " & sTempTableName & "," & DBTableName & " WHERE " & OnCompare
                     ReplaceTable.DataSet.DataSetName = Sqltmp
 
                     '8)查询新插入数据
-                    Sqltmp = "SELECT " & Mid(ResultExpTmp, 2, Len(ResultExpTmp)) & _
+                    Sqltmp = "SELECT " & Mid(SelectTargetCol, 2, Len(SelectTargetCol)) & _
                         ",'新插入数据' AS 操作说明" & _
                         " FROM " & sTempTableName & " LEFT JOIN " & DBTableName & _
-                        " ON " & SubjectCondition & " WHERE " & DBTableName & ".stu_code IS NULL"
+                        " ON " & OnCompare & " WHERE " & DBTableName & ".stu_code IS NULL"
                     InsertTable = InDBAccess.QueryData(Sqltmp, "").Tables(0)
 
 
-                    Sqltmp = "SELECT " & Mid(ResultExpTmp, 2, Len(ResultExpTmp)) & _
+                    Sqltmp = "SELECT " & Mid(SelectTargetCol, 2, Len(SelectTargetCol)) & _
                         ",'新插入数据' AS 操作说明" & _
                         " INTO [Sheet1.DBF] IN 'C:\WINDOWS\Temp' 'dBASE IV;'" & _
                         "  FROM " & sTempTableName & _
-                        " LEFT JOIN " & DBTableName & " ON " & SubjectCondition & _
+                        " LEFT JOIN " & DBTableName & " ON " & OnCompare & _
                         " WHERE " & DBTableName & ".stu_code IS NULL"
                     InsertTable.DataSet.DataSetName = Sqltmp
 
@@ -549,26 +549,26 @@ Public Class frmInPutData
             End If
 
 
-            Dim strPKID As String = "trim(" & sTempTableName & "." & ResultExplain & ")"
+            Dim strPKID As String = "trim(" & sTempTableName & "." & StuCodeField & ")"
             Select Case LCase(DBTableName)
                 Case LCase("Student")
-                    Sqltmp0 = " ( " & strPKID & " + MID(" & strPKID & ",2,5) + RIGHT(" & strPKID & ",2) ) AS pkID "
+                    PkidField = " ( " & strPKID & " + MID(" & strPKID & ",2,5) + RIGHT(" & strPKID & ",2) ) AS pkID "
                 Case Else
                     If DescSubject <> "" Then
-                        Sqltmp0 = " ( " & strPKID & " + MID(" & strPKID & ",2,5) + RIGHT(" & strPKID & ",2) )+MySubject AS pkID "
+                        PkidField = " ( " & strPKID & " + MID(" & strPKID & ",2,5) + RIGHT(" & strPKID & ",2) )+MySubject AS pkID "
                     Else
-                        Sqltmp0 = " ( " & strPKID & " + MID(" & strPKID & ",2,5) + RIGHT(" & strPKID & ",2) ) AS pkID "
+                        PkidField = " ( " & strPKID & " + MID(" & strPKID & ",2,5) + RIGHT(" & strPKID & ",2) ) AS pkID "
                     End If
 
             End Select
             '获取没有在数据库中存在的数据
             Dim QueryTable As String
-            QueryTable = " SELECT " & Sqltmp0 & "," & Mid(Conditions, 2, Len(Conditions)) & _
-                " FROM " & sTempTableName & " LEFT JOIN " & DBTableName & " ON " & SubjectCondition & _
+            QueryTable = " SELECT " & PkidField & "," & Mid(SourceCol, 2, Len(SourceCol)) & _
+                " FROM " & sTempTableName & " LEFT JOIN " & DBTableName & " ON " & OnCompare & _
                                 " WHERE " & DBTableName & ".stu_code IS NULL OR TRIM(" & DBTableName & ".stu_code)=''"
 
             Dim nameStr As String = "U.stu_name AS Excel中姓名"
-            If Conditions.IndexOf("stu_name") < 0 Then
+            If SourceCol.IndexOf("stu_name") < 0 Then
                 nameStr = "'' AS Excel中姓名"
             End If
 
@@ -586,13 +586,13 @@ Public Class frmInPutData
                 End If
 
                 Sqltmp = "UPDATE " & DBTableName & "," & sTempTableName & _
-                " SET " & Mid(DataConditions, 2, Len(DataConditions)) & _
-                " WHERE " & SubjectCondition
+                " SET " & Mid(UpdateClause, 2, Len(UpdateClause)) & _
+                " WHERE " & OnCompare
                 InDBAccess.ExeSQL(Sqltmp)
 
             End If
 
-            Sqltmp = " INSERT INTO " & DBTableName & " (pkID " & DataFields & ")" & QueryTable
+            Sqltmp = " INSERT INTO " & DBTableName & " (pkID " & TargetCol & ")" & QueryTable
 
             InDBAccess.ExeSQL(Sqltmp)
             gUserInfo.AppInfo(Me, "替换代码信息……", Nothing)
@@ -611,11 +611,11 @@ Public Class frmInPutData
             End If
 
 
-            For Each tmpColumn As DataColumn In OldImportdt.Columns
-                If SubjectTableName.Columns.Contains(Trim(tmpColumn.ColumnName)) Then
+            For Each tmpColumn As DataColumn In objSourceMap.Columns
+                If CodeDescTable.Columns.Contains(Trim(tmpColumn.ColumnName)) Then
                     Sqltmp = "UPDATE " & DBTableName & _
-                        " INNER JOIN " & CommonFunction.CheckNull(SubjectTableName.Rows(0).Item(Trim(tmpColumn.ColumnName)), "字符") & " ON " & DBTableName & "." & Trim(tmpColumn.ColumnName) & " = " & CommonFunction.CheckNull(SubjectTableName.Rows(0).Item(Trim(tmpColumn.ColumnName)), "字符") & ".ms" & _
-                         " SET " & DBTableName & "." & Microsoft.VisualBasic.Right(Trim(tmpColumn.ColumnName), Len(Trim(tmpColumn.ColumnName)) - 4) & " = " & CommonFunction.CheckNull(SubjectTableName.Rows(0).Item(Trim(tmpColumn.ColumnName)), "字符") & ".dm"
+                        " INNER JOIN " & CommonFunction.CheckNull(CodeDescTable.Rows(0).Item(Trim(tmpColumn.ColumnName)), "字符") & " ON " & DBTableName & "." & Trim(tmpColumn.ColumnName) & " = " & CommonFunction.CheckNull(CodeDescTable.Rows(0).Item(Trim(tmpColumn.ColumnName)), "字符") & ".ms" & _
+                         " SET " & DBTableName & "." & Microsoft.VisualBasic.Right(Trim(tmpColumn.ColumnName), Len(Trim(tmpColumn.ColumnName)) - 4) & " = " & CommonFunction.CheckNull(CodeDescTable.Rows(0).Item(Trim(tmpColumn.ColumnName)), "字符") & ".dm"
                     InDBAccess.ExeSQL(Sqltmp)
                 End If
             Next

@@ -126,7 +126,7 @@ Public Class frmInPutDataImp
 
     Private Function InputData() As Boolean
 
-        Dim TargetCol, SourceCol As String
+        Dim TargetCol, strSql As String
         Dim ColsArray As New ArrayList
 
         '准备Excel导入数据
@@ -164,29 +164,29 @@ Public Class frmInPutDataImp
                 If modPublic.Input_Stu_Code = "" Or modPublic.Input_Stu_Name = "" Then Throw New System.Exception("错误：系统出现异常错误，请与系统管理员联系")
 
 
-                SourceCol = " SELECT " & modPublic.Input_Stu_Code.Trim & " AS 学号 , '不属于本机构' AS  错误原因 FROM " & Me.sTempTableName & " WHERE MID(" & modPublic.Input_Stu_Code.Trim & ",2," & modPublic.gUserInfo.UnitCode.Trim.Length & ") <> '" & Replace(modPublic.gUserInfo.UnitCode.Trim, "'", "''") & "' "
-                Me.ErrTable = Me.InDBAccess.QueryData(SourceCol, "").Tables(0)
+                strSql = " SELECT " & modPublic.Input_Stu_Code.Trim & " AS 学号 , '不属于本机构' AS  错误原因 FROM " & Me.sTempTableName & " WHERE MID(" & modPublic.Input_Stu_Code.Trim & ",2," & modPublic.gUserInfo.UnitCode.Trim.Length & ") <> '" & Replace(modPublic.gUserInfo.UnitCode.Trim, "'", "''") & "' "
+                Me.ErrTable = Me.InDBAccess.QueryData(strSql, "").Tables(0)
                 Dim iErrCount As Integer = Me.ErrTable.Rows.Count
 
-                SourceCol = " SELECT COUNT(" & modPublic.Input_Stu_Code.Trim & ") FROM " & Me.sTempTableName
-                Dim iTotalCount As Integer = CommonFunction.CheckNull(Me.InDBAccess.QueryData(SourceCol, "").Tables(0).Rows(0).Item(0), False, False)
+                strSql = " SELECT COUNT(" & modPublic.Input_Stu_Code.Trim & ") FROM " & Me.sTempTableName
+                Dim iTotalCount As Integer = CommonFunction.CheckNull(Me.InDBAccess.QueryData(strSql, "").Tables(0).Rows(0).Item(0), False, False)
 
                 If iErrCount >= 1 Then
                     MsgBox("共有" & iTotalCount & "条数据，其中有" & iErrCount & "条学生记录不属于当前机构，这些学生不做导入处理", MsgBoxStyle.Information, "提示")
-                    SourceCol = " DELETE FROM " & Me.sTempTableName & " WHERE  MID(" & modPublic.Input_Stu_Code.Trim & ",2," & modPublic.gUserInfo.UnitCode.Trim.Length & ") <> '" & Replace(modPublic.gUserInfo.UnitCode.Trim, "'", "''") & "' "
-                    Me.InDBAccess.ExeSQL(SourceCol)
+                    strSql = " DELETE FROM " & Me.sTempTableName & " WHERE  MID(" & modPublic.Input_Stu_Code.Trim & ",2," & modPublic.gUserInfo.UnitCode.Trim.Length & ") <> '" & Replace(modPublic.gUserInfo.UnitCode.Trim, "'", "''") & "' "
+                    Me.InDBAccess.ExeSQL(strSql)
                 End If
 
-                SourceCol = "UPDATE " & Me.sTempTableName & " SET " & modPublic.Input_Stu_Name.Trim & " = TRIM(" & modPublic.Input_Stu_Name & ") "
-                Me.InDBAccess.ExeSQL(SourceCol)
+                strSql = "UPDATE " & Me.sTempTableName & " SET " & modPublic.Input_Stu_Name.Trim & " = TRIM(" & modPublic.Input_Stu_Name & ") "
+                Me.InDBAccess.ExeSQL(strSql)
 
-                SourceCol = "UPDATE " & Me.sTempTableName & " SET " & modPublic.Input_Stu_Name & " = TRIM(LEFT(" & modPublic.Input_Stu_Name & ",2)) + TRIM(RIGHT(" & modPublic.Input_Stu_Name & ",LEN(" & modPublic.Input_Stu_Name & ")-2)) " & " WHERE LEN(" & modPublic.Input_Stu_Name & ")>=2 "
-                Me.InDBAccess.ExeSQL(SourceCol)
-                SourceCol = "UPDATE " & Me.sTempTableName & " SET " & modPublic.Input_Stu_Name & " = TRIM(LEFT(" & modPublic.Input_Stu_Name & ",LEN(" & modPublic.Input_Stu_Name & ")-2)) + TRIM(RIGHT(" & modPublic.Input_Stu_Name & ",2)) " & " WHERE LEN(" & modPublic.Input_Stu_Name & ")>=2 "
-                Me.InDBAccess.ExeSQL(SourceCol)
+                strSql = "UPDATE " & Me.sTempTableName & " SET " & modPublic.Input_Stu_Name & " = TRIM(LEFT(" & modPublic.Input_Stu_Name & ",2)) + TRIM(RIGHT(" & modPublic.Input_Stu_Name & ",LEN(" & modPublic.Input_Stu_Name & ")-2)) " & " WHERE LEN(" & modPublic.Input_Stu_Name & ")>=2 "
+                Me.InDBAccess.ExeSQL(strSql)
+                strSql = "UPDATE " & Me.sTempTableName & " SET " & modPublic.Input_Stu_Name & " = TRIM(LEFT(" & modPublic.Input_Stu_Name & ",LEN(" & modPublic.Input_Stu_Name & ")-2)) + TRIM(RIGHT(" & modPublic.Input_Stu_Name & ",2)) " & " WHERE LEN(" & modPublic.Input_Stu_Name & ")>=2 "
+                Me.InDBAccess.ExeSQL(strSql)
 
-                SourceCol = " UPDATE " & Me.sTempTableName & " SET " & modPublic.Input_Stu_Name.Trim & " = LEFT(" & modPublic.Input_Stu_Name & ",1) + '  '+ RIGHT(" & modPublic.Input_Stu_Name & ",1) " & " WHERE LEN(" & modPublic.Input_Stu_Name & ") = 2 "
-                Me.InDBAccess.ExeSQL(SourceCol)
+                strSql = " UPDATE " & Me.sTempTableName & " SET " & modPublic.Input_Stu_Name.Trim & " = LEFT(" & modPublic.Input_Stu_Name & ",1) + '  '+ RIGHT(" & modPublic.Input_Stu_Name & ",1) " & " WHERE LEN(" & modPublic.Input_Stu_Name & ") = 2 "
+                Me.InDBAccess.ExeSQL(strSql)
             End If
             Call StartInput(Me.InputTableName, ExcelStr)
             Return True
@@ -207,26 +207,26 @@ Public Class frmInPutDataImp
             Catch ex As Exception
             End Try
 
-            Dim SourceCol As String
+            Dim strSql As String
             modPublic.gUserInfo.AppInfo(Me, "检查数据表并构造数据集……", Nothing)
 
             Try
-                SourceCol = " SELECT * INTO " & sTempTableName & " FROM [" & Trim(TableName) & "$]  IN " & INstrConn
-                InDBAccess.ExeSQL(SourceCol)
+                strSql = " SELECT * INTO " & sTempTableName & " FROM [" & Trim(TableName) & "$]  IN " & INstrConn
+                InDBAccess.ExeSQL(strSql)
 
-                SourceCol = "ALTER TABLE " & sTempTableName & " ADD 科目 char(30)"
-                Me.InDBAccess.ExeSQL(SourceCol)
+                strSql = "ALTER TABLE " & sTempTableName & " ADD 科目 char(30)"
+                Me.InDBAccess.ExeSQL(strSql)
 
-                SourceCol = "UPDATE " & Me.sTempTableName & " SET 科目='" & Replace(Me.cboSubject.Text, "'", "''") & "'"
-                Me.InDBAccess.ExeSQL(SourceCol)
+                strSql = "UPDATE " & Me.sTempTableName & " SET 科目='" & Replace(Me.cboSubject.Text, "'", "''") & "'"
+                Me.InDBAccess.ExeSQL(strSql)
 
             Catch ex As Exception
                 Throw New UserException("表名称[" & TableName & "]不存在,请重新输入Excel工作区名称")
             End Try
 
-            SourceCol = "SELECT TOP 1 * FROM " & sTempTableName
+            strSql = "SELECT TOP 1 * FROM " & sTempTableName
 
-            Dim objSourceTable As DataTable = Me.InDBAccess.QueryData(SourceCol, "").Tables(0)
+            Dim objSourceTable As DataTable = Me.InDBAccess.QueryData(strSql, "").Tables(0)
 
             Return objSourceTable
         Catch ex As UserException
@@ -259,11 +259,11 @@ Public Class frmInPutDataImp
     Private Function StartInput(ByVal SourceTableName As String, ByVal strInConn As String)
 
         Dim dsFields As New DataSet
-        Dim SourceCol, TargetCol, SelectTargetCol, GuidFieldName, OnCompare, PkidField, TmpPkID As String
+        Dim SourceCol, TargetCol, SelectTargetCol, StuCodeField, OnCompare, PkidField, TmpPkID As String
         Dim strSql As String
         Dim objColumn As DataColumn
 
-        GuidFieldName = ""
+        StuCodeField = ""
 
         Dim objSourceMap As DataTable
         Dim updateClause_fm, updateClause_dm As String
@@ -282,7 +282,7 @@ Public Class frmInPutDataImp
                 objSourceMap = FilesTable
             End If
 
-            Dim objReplace As DataTable = dsFields.Tables("代码描述对照")
+            Dim CodeDescTable As DataTable = dsFields.Tables("代码描述对照")
             For Each objColumn In objSourceMap.Columns
                 If CommonFunction.CheckNull(objSourceMap.Rows(0).Item(objColumn), "字符") <> "" And UCase(CommonFunction.CheckNull(objSourceMap.Rows(0).Item(objColumn), "字符")) <> "PKID" Then
                     updateClause_fm = updateClause_fm & "," & Me.DBTableName & "." & objColumn.ColumnName & "=TRIM(" & Me.sTempTableName & "." & CommonFunction.CheckNull(objSourceMap.Rows(0).Item(objColumn), "字符") & ")"
@@ -298,7 +298,7 @@ Public Class frmInPutDataImp
                         Catch
                         End Try
 
-                        GuidFieldName = CommonFunction.CheckNull(objSourceMap.Rows(0).Item(objColumn), "字符")
+                        StuCodeField = CommonFunction.CheckNull(objSourceMap.Rows(0).Item(objColumn), "字符")
                     End If
                     If LCase(objColumn.ColumnName) = "des_subject" Then
                         OnCompare = OnCompare & " AND " & Me.DBTableName & "." & objColumn.ColumnName & "=" & Me.sTempTableName & "." & CommonFunction.CheckNull(objSourceMap.Rows(0).Item(objColumn), "字符")
@@ -314,10 +314,10 @@ Public Class frmInPutDataImp
                     ShowTitle = "未覆盖数据"
                 End If
                 Try '创建操作信息集数据
-                    strSql = "SELECT " & Mid(SelectTargetCol, 2, Len(SelectTargetCol)) & ",'不存在学号' AS 错误原因 FROM " & sTempTableName & " WHERE " & GuidFieldName & " IS NULL OR TRIM(" & GuidFieldName & ")=''"
+                    strSql = "SELECT " & Mid(SelectTargetCol, 2, Len(SelectTargetCol)) & ",'不存在学号' AS 错误原因 FROM " & sTempTableName & " WHERE " & StuCodeField & " IS NULL OR TRIM(" & StuCodeField & ")=''"
                     Dim objErrTable As DataTable = Me.InDBAccess.QueryData(strSql, "").Tables(0)
                     If objErrTable.Rows.Count > 0 Then
-                        strSql = "DELETE FROM " & sTempTableName & " WHERE " & GuidFieldName & " IS NULL OR TRIM(" & GuidFieldName & ")=''"
+                        strSql = "DELETE FROM " & sTempTableName & " WHERE " & StuCodeField & " IS NULL OR TRIM(" & StuCodeField & ")=''"
                         Me.InDBAccess.ExeSQL(strSql)
                         Me.ErrTable = objErrTable
                     Else
@@ -336,33 +336,33 @@ Public Class frmInPutDataImp
             End If
 
             Dim SourceInsertSQL As String
-            TmpPkID = "trim(" & Me.sTempTableName & "." & GuidFieldName & ")"
-            PkidField = " ( " & TmpPkID & " + MID(" & TmpPkID & ",2,5) + RIGHT(" & TmpPkID & ",4)+" & GuidFieldName & " ) AS pkID "
+            TmpPkID = "trim(" & Me.sTempTableName & "." & StuCodeField & ")"
+            PkidField = " ( " & TmpPkID & " + MID(" & TmpPkID & ",2,5) + RIGHT(" & TmpPkID & ",4)+" & StuCodeField & " ) AS pkID "
 
             SourceInsertSQL = " SELECT " & PkidField & "," & Mid(SourceCol, 2, Len(SourceCol)) & " FROM " & Me.sTempTableName & " LEFT JOIN " & Me.DBTableName & " ON " & OnCompare & " WHERE " & Me.DBTableName & ".stu_code IS NULL OR TRIM(" & Me.DBTableName & ".stu_code)=''"
 
             '更新操作
             If Me.chkReplace.Checked Then
-                SourceCol = "UPDATE " & Me.DBTableName & "," & Me.sTempTableName & " SET " & Mid(updateClause_fm, 2, Len(updateClause_fm)) & " WHERE " & OnCompare
+                strSql = "UPDATE " & Me.DBTableName & "," & Me.sTempTableName & " SET " & Mid(updateClause_fm, 2, Len(updateClause_fm)) & " WHERE " & OnCompare
 
-                Me.InDBAccess.ExeSQL(SourceCol)
+                Me.InDBAccess.ExeSQL(strSql)
             End If
 
             '插入操作
-            SourceCol = "INSERT INTO " & Me.DBTableName & " (pkID " & TargetCol & ")" & SourceInsertSQL
-            Me.InDBAccess.ExeSQL(SourceCol)
+            strSql = "INSERT INTO " & Me.DBTableName & " (pkID " & TargetCol & ")" & SourceInsertSQL
+            Me.InDBAccess.ExeSQL(strSql)
 
             modPublic.gUserInfo.AppInfo(Me, "替换代码信息……", Nothing)
             For Each objColumn In objSourceMap.Columns
-                If objReplace.Columns.Contains(Trim(objColumn.ColumnName)) Then
-                    SourceCol = "UPDATE " & Me.DBTableName & " INNER JOIN " & CommonFunction.CheckNull(objReplace.Rows(0).Item(Trim(objColumn.ColumnName)), "字符") & " ON " & Me.DBTableName & "." & Trim(objColumn.ColumnName) & " = " & CommonFunction.CheckNull(objReplace.Rows(0).Item(Trim(objColumn.ColumnName)), "字符") & ".ms" & " SET " & Me.DBTableName & "." & Microsoft.VisualBasic.Right(Trim(objColumn.ColumnName), Len(Trim(objColumn.ColumnName)) - 4) & " = " & CommonFunction.CheckNull(objReplace.Rows(0).Item(Trim(objColumn.ColumnName)), "字符") & ".dm"
-                    Me.InDBAccess.ExeSQL(SourceCol)
+                If CodeDescTable.Columns.Contains(Trim(objColumn.ColumnName)) Then
+                    strSql = "UPDATE " & Me.DBTableName & " INNER JOIN " & CommonFunction.CheckNull(CodeDescTable.Rows(0).Item(Trim(objColumn.ColumnName)), "字符") & " ON " & Me.DBTableName & "." & Trim(objColumn.ColumnName) & " = " & CommonFunction.CheckNull(CodeDescTable.Rows(0).Item(Trim(objColumn.ColumnName)), "字符") & ".ms" & " SET " & Me.DBTableName & "." & Microsoft.VisualBasic.Right(Trim(objColumn.ColumnName), Len(Trim(objColumn.ColumnName)) - 4) & " = " & CommonFunction.CheckNull(CodeDescTable.Rows(0).Item(Trim(objColumn.ColumnName)), "字符") & ".dm"
+                    Me.InDBAccess.ExeSQL(strSql)
                 End If
             Next
 
 
-            SourceCol = "UPDATE " & Me.DBTableName & " T,Student S SET T.stu_name=S.stu_name,T.pkIDstudent=S.pkID,T.pkID=S.pkID + T.subject WHERE T.stu_code=S.stu_code"
-            Me.InDBAccess.ExeSQL(SourceCol)
+            strSql = "UPDATE " & Me.DBTableName & " T,Student S SET T.stu_name=S.stu_name,T.pkIDstudent=S.pkID,T.pkID=S.pkID + T.subject WHERE T.stu_code=S.stu_code"
+            Me.InDBAccess.ExeSQL(strSql)
 
             If modPublic.gUserInfo.ShowInput Then
                 Call ShowInputData()
@@ -370,17 +370,17 @@ Public Class frmInPutDataImp
                 modPublic.gUserInfo.AppInfo(Me, "数据导入成功！", Nothing)
             End If
 
-            SourceCol = "DELETE FROM " & Me.DBTableName & " WHERE pkID IS NULL OR TRIM(pkID)=''"
-            Me.InDBAccess.ExeSQL(SourceCol)
-            SourceCol = "DELETE FROM " & Me.DBTableName & " WHERE pkIDStudent IS NULL OR TRIM(pkIDStudent)=''"
-            Me.InDBAccess.ExeSQL(SourceCol)
+            strSql = "DELETE FROM " & Me.DBTableName & " WHERE pkID IS NULL OR TRIM(pkID)=''"
+            Me.InDBAccess.ExeSQL(strSql)
+            strSql = "DELETE FROM " & Me.DBTableName & " WHERE pkIDStudent IS NULL OR TRIM(pkIDStudent)=''"
+            Me.InDBAccess.ExeSQL(strSql)
 
         Catch ex As Exception
             Throw New System.Exception(ex.Message)
         Finally
             Try
-                SourceCol = "DROP TABLE " & Me.sTempTableName
-                Me.InDBAccess.ExeSQL(SourceCol)
+                strSql = "DROP TABLE " & Me.sTempTableName
+                Me.InDBAccess.ExeSQL(strSql)
             Catch ex As Exception
             End Try
         End Try
@@ -433,7 +433,7 @@ Public Class frmInPutDataImp
         modPublic.gUserInfo.AppInfo(Me, strMessage, Nothing)
     End Sub
 
-    Private Sub frmInPutData_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmInPutDataImp_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         SendFace("导入客观题分文件须包含学号、分数两列")
         Me.FilePath = modPublic.gUserInfo.AppPath & "\" & "IOFiles.xml"
 
@@ -481,7 +481,7 @@ Public Class frmInPutDataImp
 #Region "=="
     Private Function InputDataDBF() As Boolean
 
-        Dim TargetCol, SourceCol As String
+        Dim TargetCol, strSql As String
         Dim ColsArray As New ArrayList
 
         Try
@@ -517,29 +517,29 @@ Public Class frmInPutDataImp
                 If modPublic.Input_Stu_Code = "" Or modPublic.Input_Stu_Name = "" Then Throw New System.Exception("错误：系统出现异常错误，请与系统管理员联系")
 
 
-                SourceCol = " SELECT " & modPublic.Input_Stu_Code.Trim & " AS 学号 , '不属于本机构' AS  错误原因 FROM " & Me.sTempTableName & " WHERE MID(" & modPublic.Input_Stu_Code.Trim & ",2," & modPublic.gUserInfo.UnitCode.Trim.Length & ") <> '" & Replace(modPublic.gUserInfo.UnitCode.Trim, "'", "''") & "' "
-                Me.ErrTable = Me.InDBAccess.QueryData(SourceCol, "").Tables(0)
+                strSql = " SELECT " & modPublic.Input_Stu_Code.Trim & " AS 学号 , '不属于本机构' AS  错误原因 FROM " & Me.sTempTableName & " WHERE MID(" & modPublic.Input_Stu_Code.Trim & ",2," & modPublic.gUserInfo.UnitCode.Trim.Length & ") <> '" & Replace(modPublic.gUserInfo.UnitCode.Trim, "'", "''") & "' "
+                Me.ErrTable = Me.InDBAccess.QueryData(strSql, "").Tables(0)
                 Dim iErrCount As Integer = Me.ErrTable.Rows.Count
 
-                SourceCol = " SELECT COUNT(" & modPublic.Input_Stu_Code.Trim & ") FROM " & Me.sTempTableName
-                Dim iTotalCount As Integer = CommonFunction.CheckNull(Me.InDBAccess.QueryData(SourceCol, "").Tables(0).Rows(0).Item(0), False, False)
+                strSql = " SELECT COUNT(" & modPublic.Input_Stu_Code.Trim & ") FROM " & Me.sTempTableName
+                Dim iTotalCount As Integer = CommonFunction.CheckNull(Me.InDBAccess.QueryData(strSql, "").Tables(0).Rows(0).Item(0), False, False)
 
                 If iErrCount >= 1 Then
                     MsgBox("共有" & iTotalCount & "条数据，其中有" & iErrCount & "条学生记录不属于当前机构，这些学生不做导入处理", MsgBoxStyle.Information, "提示")
-                    SourceCol = " DELETE FROM " & Me.sTempTableName & " WHERE  MID(" & modPublic.Input_Stu_Code.Trim & ",2," & modPublic.gUserInfo.UnitCode.Trim.Length & ") <> '" & Replace(modPublic.gUserInfo.UnitCode.Trim, "'", "''") & "' "
-                    Me.InDBAccess.ExeSQL(SourceCol)
+                    strSql = " DELETE FROM " & Me.sTempTableName & " WHERE  MID(" & modPublic.Input_Stu_Code.Trim & ",2," & modPublic.gUserInfo.UnitCode.Trim.Length & ") <> '" & Replace(modPublic.gUserInfo.UnitCode.Trim, "'", "''") & "' "
+                    Me.InDBAccess.ExeSQL(strSql)
                 End If
 
-                SourceCol = "UPDATE " & Me.sTempTableName & " SET " & modPublic.Input_Stu_Name.Trim & " = TRIM(" & modPublic.Input_Stu_Name & ") "
-                Me.InDBAccess.ExeSQL(SourceCol)
+                strSql = "UPDATE " & Me.sTempTableName & " SET " & modPublic.Input_Stu_Name.Trim & " = TRIM(" & modPublic.Input_Stu_Name & ") "
+                Me.InDBAccess.ExeSQL(strSql)
 
-                SourceCol = "UPDATE " & Me.sTempTableName & " SET " & modPublic.Input_Stu_Name & " = TRIM(LEFT(" & modPublic.Input_Stu_Name & ",2)) + TRIM(RIGHT(" & modPublic.Input_Stu_Name & ",LEN(" & modPublic.Input_Stu_Name & ")-2)) " & " WHERE LEN(" & modPublic.Input_Stu_Name & ")>=2 "
-                Me.InDBAccess.ExeSQL(SourceCol)
-                SourceCol = "UPDATE " & Me.sTempTableName & " SET " & modPublic.Input_Stu_Name & " = TRIM(LEFT(" & modPublic.Input_Stu_Name & ",LEN(" & modPublic.Input_Stu_Name & ")-2)) + TRIM(RIGHT(" & modPublic.Input_Stu_Name & ",2)) " & " WHERE LEN(" & modPublic.Input_Stu_Name & ")>=2 "
-                Me.InDBAccess.ExeSQL(SourceCol)
+                strSql = "UPDATE " & Me.sTempTableName & " SET " & modPublic.Input_Stu_Name & " = TRIM(LEFT(" & modPublic.Input_Stu_Name & ",2)) + TRIM(RIGHT(" & modPublic.Input_Stu_Name & ",LEN(" & modPublic.Input_Stu_Name & ")-2)) " & " WHERE LEN(" & modPublic.Input_Stu_Name & ")>=2 "
+                Me.InDBAccess.ExeSQL(strSql)
+                strSql = "UPDATE " & Me.sTempTableName & " SET " & modPublic.Input_Stu_Name & " = TRIM(LEFT(" & modPublic.Input_Stu_Name & ",LEN(" & modPublic.Input_Stu_Name & ")-2)) + TRIM(RIGHT(" & modPublic.Input_Stu_Name & ",2)) " & " WHERE LEN(" & modPublic.Input_Stu_Name & ")>=2 "
+                Me.InDBAccess.ExeSQL(strSql)
 
-                SourceCol = " UPDATE " & Me.sTempTableName & " SET " & modPublic.Input_Stu_Name.Trim & " = LEFT(" & modPublic.Input_Stu_Name & ",1) + '  '+ RIGHT(" & modPublic.Input_Stu_Name & ",1) " & " WHERE LEN(" & modPublic.Input_Stu_Name & ") = 2 "
-                Me.InDBAccess.ExeSQL(SourceCol)
+                strSql = " UPDATE " & Me.sTempTableName & " SET " & modPublic.Input_Stu_Name.Trim & " = LEFT(" & modPublic.Input_Stu_Name & ",1) + '  '+ RIGHT(" & modPublic.Input_Stu_Name & ",1) " & " WHERE LEN(" & modPublic.Input_Stu_Name & ") = 2 "
+                Me.InDBAccess.ExeSQL(strSql)
             End If
             Call StartInput(Me.InputTableName, dbfConnStr)
             Return True
@@ -560,26 +560,26 @@ Public Class frmInPutDataImp
             Catch ex As Exception
             End Try
 
-            Dim SourceCol As String
+            Dim strSql As String
             modPublic.gUserInfo.AppInfo(Me, "检查数据表并构造数据集……", Nothing)
 
             Try
-                SourceCol = " SELECT * INTO " & sTempTableName & " FROM [" & Trim(TableName) & "]  IN " & INstrConn
-                InDBAccess.ExeSQL(SourceCol)
+                strSql = " SELECT * INTO " & sTempTableName & " FROM [" & Trim(TableName) & "]  IN " & INstrConn
+                InDBAccess.ExeSQL(strSql)
 
-                SourceCol = "ALTER TABLE " & sTempTableName & " ADD 科目 char(30)"
-                Me.InDBAccess.ExeSQL(SourceCol)
+                strSql = "ALTER TABLE " & sTempTableName & " ADD 科目 char(30)"
+                Me.InDBAccess.ExeSQL(strSql)
 
-                SourceCol = "UPDATE " & Me.sTempTableName & " SET 科目='" & Replace(Me.cboSubject.Text, "'", "''") & "'"
-                Me.InDBAccess.ExeSQL(SourceCol)
+                strSql = "UPDATE " & Me.sTempTableName & " SET 科目='" & Replace(Me.cboSubject.Text, "'", "''") & "'"
+                Me.InDBAccess.ExeSQL(strSql)
 
             Catch ex As Exception
                 Throw New UserException(ex.Message)
             End Try
 
-            SourceCol = "SELECT TOP 1 * FROM " & sTempTableName
+            strSql = "SELECT TOP 1 * FROM " & sTempTableName
 
-            Dim objSourceTable As DataTable = Me.InDBAccess.QueryData(SourceCol, "").Tables(0)
+            Dim objSourceTable As DataTable = Me.InDBAccess.QueryData(strSql, "").Tables(0)
 
             Return objSourceTable
         Catch ex As UserException
