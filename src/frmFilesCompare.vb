@@ -55,19 +55,19 @@ Public Class frmFilesCompare
             ResultTable.Columns.Add("导入Excel的列名", Type.GetType("System.String"))
 
             '将源表中所有的字段添加到数组ArrColName中
-            Dim ColumnName As DataColumn
+            Dim objColumn As DataColumn
             ArrColName.Clear()
-            For Each ColumnName In Source_Table.Columns
-                ArrColName.Add(ColumnName.ColumnName)
+            For Each objColumn In Source_Table.Columns
+                ArrColName.Add(objColumn.ColumnName)
             Next
 
-            For Each ColumnName In Files_Table.Columns
+            For Each objColumn In Files_Table.Columns
                 Dim newrow As DataRow = ResultTable.NewRow
-                newrow("数据库字段") = ColumnName.ColumnName
+                newrow("数据库字段") = objColumn.ColumnName
                 ' Row 0 of Files_Table holds each field's description, so Files_Table needs at
                 ' least one row. With none, the error reaches DoFormLoad and is only reported.
-                newrow("数据库字段描述") = CommonFunction.CheckNull(Files_Table.Rows(0)(ColumnName), "字符")
-                newrow("导入Excel的列名") = GetSourceColName(CheckNull(Files_Table.Rows(0)(ColumnName), "字符"), ColumnName.ColumnName)
+                newrow("数据库字段描述") = CommonFunction.CheckNull(Files_Table.Rows(0)(objColumn), "字符")
+                newrow("导入Excel的列名") = GetSourceColName(CheckNull(Files_Table.Rows(0)(objColumn), "字符"), objColumn.ColumnName)
                 ResultTable.Rows.Add(newrow)
             Next
 
@@ -77,16 +77,16 @@ Public Class frmFilesCompare
             Throw New System.Exception(ex.Message)
         End Try
     End Function
-    Private Function GetSourceColName(ByVal FilesColName As String, ByVal OleFilesColName As String) As String
+    Private Function GetSourceColName(ByVal FieldDescription As String, ByVal FieldName As String) As String
         Try
             ' The description is matched against the source columns first and the database field
             ' name second. A field matching neither gets an empty Excel column name.
-            If Source_Table.Columns.Contains(FilesColName) = True Then
-                Return FilesColName
+            If Source_Table.Columns.Contains(FieldDescription) = True Then
+                Return FieldDescription
             End If
 
-            If Source_Table.Columns.Contains(OleFilesColName) = True Then
-                Return OleFilesColName
+            If Source_Table.Columns.Contains(FieldName) = True Then
+                Return FieldName
             End If
             Return ""
         Catch ex As Exception

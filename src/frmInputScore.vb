@@ -4,7 +4,7 @@ Imports TorriZa.BasicClass2.Common
 
 Public Class frmInputScore
 
-    Dim tmpArrayList As New ArrayList
+    Dim FileArrayList As New ArrayList
     Dim ErrArrayList As New ArrayList
     Declare Function GetShortPathName _
     Lib "kernel32.dll" Alias "GetShortPathNameA" _
@@ -116,55 +116,55 @@ Public Class frmInputScore
             Dim i As Integer
             Dim SearchString As String
             Dim Str As String
-            Dim MdbStr As String
-            Dim TableName As String
-            Dim ColumnName As String
+            Dim ShortPath As String
+            Dim FolderPath As String
+            Dim TempTableName As String
             butSure.Enabled = False
             ErrArrayList.Clear()
             SearchString = "ON CSTR(D.s_exam_room ) = TRIM(S.S_room_num)  "
             gUserInfo.AppInfo(Me, "正在导入，请稍候...")
-            TableName = Trim(txtPath.Text)
+            FolderPath = Trim(txtPath.Text)
             Dim FileName As String
-            For Each FileName In tmpArrayList
-                Str = TableName & "\" & FileName
+            For Each FileName In FileArrayList
+                Str = FolderPath & "\" & FileName
                 ' The call writes the 8.3 short form of the path into BufferString and returns its
                 ' length; Left keeps only that many characters.
                 i = GetShortPathName(Str, BufferString, 256)
-                MdbStr = Microsoft.VisualBasic.Left(BufferString, i)
-                MdbStr = Replace(MdbStr, vbNullChar, "").Trim
+                ShortPath = Microsoft.VisualBasic.Left(BufferString, i)
+                ShortPath = Replace(ShortPath, vbNullChar, "").Trim
                 ' File name and folder come from the short path, so the SELECT below names the
                 ' table and folder in their 8.3 form.
-                FileName = System.IO.Path.GetFileName(MdbStr)
-                ' TableName now holds the short folder and is reused as the folder for the next
+                FileName = System.IO.Path.GetFileName(ShortPath)
+                ' FolderPath now holds the short folder and is reused as the folder for the next
                 ' file.
-                TableName = System.IO.Path.GetDirectoryName(MdbStr)
+                FolderPath = System.IO.Path.GetDirectoryName(ShortPath)
                 ' The temporary table is named per user code, so each user copies into a separate
                 ' table.
-                ColumnName = "SupExamAcm_Input_" & gUserInfo.UserCode.Trim
+                TempTableName = "SupExamAcm_Input_" & gUserInfo.UserCode.Trim
                 ' The drop fails when no earlier copy exists, so its error is ignored.
                 Try
-                    Str = "DROP TABLE " & ColumnName
+                    Str = "DROP TABLE " & TempTableName
                     cDBAccess.ExeSQL(Str)
                 Catch ex As Exception
                 End Try
                 ' Apostrophes in the folder are doubled so the path stays inside its quoted
                 ' literal in the IN clause.
-                Str = "SELECT * INTO " & ColumnName & " FROM [" & FileName & "] IN  '" & Replace(TableName, "'", "''") & "' 'dBASE IV;'"
+                Str = "SELECT * INTO " & TempTableName & " FROM [" & FileName & "] IN  '" & Replace(FolderPath, "'", "''") & "' 'dBASE IV;'"
                 cDBAccess.ExeSQL(Str)
                 ' When the box is cleared, KAOCHANG becomes text and gets one leading zero unless
                 ' it already starts with one, e.g. '12' becomes '012' and '012' is left as is.
                 If Not chkCheck.Checked Then
-                    Str = "alter table " & ColumnName & " alter column KAOCHANG char(10)"
+                    Str = "alter table " & TempTableName & " alter column KAOCHANG char(10)"
                     cDBAccess.ExeSQL(Str)
-                    Str = "UPDATE " & ColumnName & " SET KAOCHANG='0'+KAOCHANG WHERE LEFT(KAOCHANG,1)<>'0'"
+                    Str = "UPDATE " & TempTableName & " SET KAOCHANG='0'+KAOCHANG WHERE LEFT(KAOCHANG,1)<>'0'"
                     cDBAccess.ExeSQL(Str)
                 End If
                 ' Scores are matched by exam room, seat and subject; rows with no match are left
                 ' unchanged.
-                Str = "UPDATE SupExamAcm," & ColumnName & " SET SupExamAcm.score = " & ColumnName & ".FENSHU " _
-                                            & " WHERE SupExamAcm.s_exam_room = CSTR(" & ColumnName & ".KAOCHANG) AND" _
-                                            & " CINT(SupExamAcm.sit_num) = TRIM(" & ColumnName & ".ZUOWEI) AND" _
-                                            & " SupExamAcm.des_subject = TRIM(" & ColumnName & ".KEMU)"
+                Str = "UPDATE SupExamAcm," & TempTableName & " SET SupExamAcm.score = " & TempTableName & ".FENSHU " _
+                                            & " WHERE SupExamAcm.s_exam_room = CSTR(" & TempTableName & ".KAOCHANG) AND" _
+                                            & " CINT(SupExamAcm.sit_num) = TRIM(" & TempTableName & ".ZUOWEI) AND" _
+                                            & " SupExamAcm.des_subject = TRIM(" & TempTableName & ".KEMU)"
                 ' A file whose update reports zero or fewer rows is listed as not imported.
                 If cDBAccess.ExeSQL(Str, True) <= 0 Then
                     ErrArrayList.Add(FileName)
@@ -205,7 +205,7 @@ Public Class frmInputScore
 
     Private Sub butSure_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butSure.Click
         Try
-            tmpArrayList.Clear()
+            FileArrayList.Clear()
             Dim i As Integer
             Dim Str As String
             ' Starts at 1 to skip the header row; column 1 is the tick and column 2 the file name.
@@ -213,7 +213,7 @@ Public Class frmInputScore
                 If Me.fgQuery.Rows(i).Item(1) = True Then
                     Str = Me.fgQuery.Rows(i).Item(2)
                     If Not Trim(Str) = "" Then
-                        tmpArrayList.Add(Str)
+                        FileArrayList.Add(Str)
                     End If
                 End If
             Next

@@ -112,18 +112,18 @@ Public Class frmOutPutData
     End Sub
 
     Private Sub butBrow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butBrow.Click
-        Dim sTables As String
+        Dim sDbfName As String
         Try
             If Me.radDBF.Checked Then
                 SaveFile.Title = "请选择需要导出的 DBF 文件："
                 SaveFile.CreatePrompt = False
                 SaveFile.Filter = "DBF 文件|*.dbf"
                 If Len(Me.cFunName) <= 8 Then
-                    sTables = Me.cFunName
+                    sDbfName = Me.cFunName
                 Else
-                    sTables = Microsoft.VisualBasic.Left(Me.cFunName, 8)
+                    sDbfName = Microsoft.VisualBasic.Left(Me.cFunName, 8)
                 End If
-                SaveFile.FileName = sTables
+                SaveFile.FileName = sDbfName
                 SaveFile.ShowDialog()
                 Me.txtPath.Text = SaveFile.FileName
             Else

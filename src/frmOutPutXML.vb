@@ -17,17 +17,17 @@ Public Class frmOutPutXML
 
 #Region "私有函数"
     Private Sub ReadConfig()
-        Dim server As String
+        Dim sAppFolder As String
         Try
-            server = System.Windows.Forms.Application.StartupPath
+            sAppFolder = System.Windows.Forms.Application.StartupPath
             ' IndexOf gives -1 when \BIN is absent, and UCase makes the match case-insensitive.
             ' When the app runs under a bin folder, Config.xml is looked up in the folder above
             ' it.
-            Dim i As Int16 = UCase(server).IndexOf("\BIN")
+            Dim i As Int16 = UCase(sAppFolder).IndexOf("\BIN")
             If i > 0 Then
-                server = Microsoft.VisualBasic.Left(server, i)
+                sAppFolder = Microsoft.VisualBasic.Left(sAppFolder, i)
             End If
-            aPath = server & "\Config.xml"
+            aPath = sAppFolder & "\Config.xml"
             aDataSet.Clear()
             aDataSet.ReadXml(aPath)
             aDataTable = aDataSet.Tables("ExportInfo")
@@ -139,26 +139,26 @@ Public Class frmOutPutXML
                 Exit Sub
             End If
 
-            Dim SchoolName As New ArrayList
+            Dim SchoolNames As New ArrayList
             For iloop = 0 To tmpTable.Rows.Count - 1
                 ' Schools are collected in order of first appearance, one file per distinct value.
-                If Not SchoolName.Contains(tmpTable.Rows(iloop).Item("学校")) Then
-                    SchoolName.Add(tmpTable.Rows(iloop).Item("学校"))
+                If Not SchoolNames.Contains(tmpTable.Rows(iloop).Item("学校")) Then
+                    SchoolNames.Add(tmpTable.Rows(iloop).Item("学校"))
                 End If
             Next
             Dim jloop As Integer
-            For jloop = 0 To SchoolName.Count - 1
+            For jloop = 0 To SchoolNames.Count - 1
                 Dim aView As New DataView
                 ' Single quotes in a school name are doubled so the name cannot end the RowFilter
                 ' string literal early. Each school's rows are sorted by 学号 before export.
-                aView = New DataView(tmpTable, "学校='" & SchoolName.Item(jloop).ToString.Replace("'", "''") & "'", "学号", DataViewRowState.CurrentRows)
+                aView = New DataView(tmpTable, "学校='" & SchoolNames.Item(jloop).ToString.Replace("'", "''") & "'", "学号", DataViewRowState.CurrentRows)
                 ' Tables are cleared on each pass so that every file holds only the current
                 ' school's table.
                 aDataSet.Tables.Clear()
                 aDataSet.Tables.Add(aView.ToTable)
-                aDataSet.WriteXml(txtPath.Text & "\" & SchoolName.Item(jloop).ToString & ".XML", XmlWriteMode.WriteSchema)
-                OutXMLFileName = txtPath.Text & "\" & SchoolName.Item(jloop).ToString & ".XML"
-                EncryptFileName = txtPath.Text & "\" & SchoolName.Item(jloop).ToString & ".ETOP"
+                aDataSet.WriteXml(txtPath.Text & "\" & SchoolNames.Item(jloop).ToString & ".XML", XmlWriteMode.WriteSchema)
+                OutXMLFileName = txtPath.Text & "\" & SchoolNames.Item(jloop).ToString & ".XML"
+                EncryptFileName = txtPath.Text & "\" & SchoolNames.Item(jloop).ToString & ".ETOP"
                 Try
                     objAddEncrypt.EncryptFile(OutXMLFileName, EncryptFileName, STR_KEY)
                     ' Only the .ETOP package is left behind. If encryption fails for one school,

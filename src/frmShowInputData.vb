@@ -187,7 +187,7 @@ Public Class frmShowInputData
 #End Region
 
 #Region "窗体初始化事件"
-    Private Sub frmDataShow_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmShowInputData_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             ' The toolbar is created before the data loads, and both failures are reported through
             ' AppInfo.
