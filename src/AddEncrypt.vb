@@ -104,10 +104,9 @@ Public Class AddEncrypt
     End Sub
 
     Public Shared Function DesEncrypt(ByVal strText As String, ByVal strEncrKey As String) As String
-        Dim byKey() As Byte = Nothing
         Dim IV() As Byte = {&H12, &H34, &H56, &H78, &H90, &HAB, &HCD, &HEF}
 
-        byKey = System.Text.Encoding.UTF8.GetBytes(strEncrKey.Substring(0, 8))
+        Dim byKey() As Byte = System.Text.Encoding.UTF8.GetBytes(strEncrKey.Substring(0, 8))
         Dim des As New DESCryptoServiceProvider()
         Dim inputByteArray() As Byte = System.Text.Encoding.UTF8.GetBytes(strText)
         Dim ms As System.IO.MemoryStream = New System.IO.MemoryStream()
@@ -118,19 +117,16 @@ Public Class AddEncrypt
     End Function
 
     Public Shared Function DesDecrypt(ByVal strText As String, ByVal sDecrKey As String) As String
-        Dim byKey() As Byte = Nothing
         Dim IV() As Byte = {&H12, &H34, &H56, &H78, &H90, &HAB, &HCD, &HEF}
-        Dim inputByteArray(strText.Length) As Byte
 
-        byKey = System.Text.Encoding.UTF8.GetBytes(sDecrKey.Substring(0, 8))
+        Dim byKey() As Byte = System.Text.Encoding.UTF8.GetBytes(sDecrKey.Substring(0, 8))
         Dim des As New DESCryptoServiceProvider()
-        inputByteArray = Convert.FromBase64String(strText)
+        Dim inputByteArray() As Byte = Convert.FromBase64String(strText)
         Dim ms As System.IO.MemoryStream = New System.IO.MemoryStream()
         Dim cs As CryptoStream = New CryptoStream(ms, des.CreateDecryptor(byKey, IV), CryptoStreamMode.Write)
         cs.Write(inputByteArray, 0, inputByteArray.Length)
         cs.FlushFinalBlock()
-        Dim textj As System.Text.UTF8Encoding = New System.Text.UTF8Encoding()
-        Return textj.GetString(ms.ToArray())
+        Return System.Text.Encoding.UTF8.GetString(ms.ToArray())
     End Function
 
 End Class

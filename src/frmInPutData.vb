@@ -110,7 +110,6 @@ Public Class frmInPutData
         End Try
     End Sub
     Private Function InputData() As Boolean
-        Dim Errfiles As New System.Collections.ArrayList
         Dim FilesCompare As frmFilesCompare
         Dim TotalExamStudents As Integer
         Dim InputErrorStudents As Integer
@@ -238,9 +237,7 @@ Public Class frmInPutData
                 Throw New CommonException.UserException("表名称[" & TableName & "]不存在,请重新输入Excel工作区名称")
             End Try
             Str = "SELECT TOP 1 * FROM " & sTempTableName
-            Dim ds As DataTable = InDBAccess.QueryData(Str, "").Tables(0)
-
-            Return ds
+            Return InDBAccess.QueryData(Str, "").Tables(0)
         Catch ex As CommonException.UserException
             Throw
         Catch ex As Exception
@@ -278,7 +275,6 @@ Public Class frmInPutData
         Dim UpdateClause As String = ""
         Dim StuCodeField As String = ""
         Dim SelectTargetCol As String = ""
-        Dim DescSubjectID As String = ""
         Dim DescSubject As String = ""
         Dim OnCompare As String = ""
         Dim CodeDescTable As DataTable
@@ -838,7 +834,6 @@ Public Class frmInPutData
         btnSure.Enabled = True
     End Sub
     Private Function InputDataDBF() As Boolean
-        Dim Errfiles As New System.Collections.ArrayList
         Dim FilesCompare As frmFilesCompare
         Dim TotalExamStudents As Integer
         Dim InputErrorStudents As Integer
@@ -972,9 +967,7 @@ Public Class frmInPutData
                 Throw New CommonException.UserException(ex.Message)
             End Try
             Str = "SELECT TOP 1 * FROM " & sTempTableName
-            Dim ds As DataTable = InDBAccess.QueryData(Str, "").Tables(0)
-
-            Return ds
+            Return InDBAccess.QueryData(Str, "").Tables(0)
         Catch ex As CommonException.UserException
             Throw
         Catch ex As Exception

@@ -126,8 +126,7 @@ Public Class frmInPutDataImp
 
     Private Function InputData() As Boolean
 
-        Dim TargetCol, strSql As String
-        Dim ColsArray As New ArrayList
+        Dim strSql As String
 
         '准备Excel导入数据
         Try
@@ -140,7 +139,6 @@ Public Class frmInPutDataImp
                 InputTableName = Me.cboSheetName.Text
                 ExcelStr = "'" & FilePath & "' '" & ExcelStr & ConnStr & "'"
             Else
-                ExcelStr = ""
                 ExcelStr = "'" & FilePath & "'"
             End If
 
@@ -226,9 +224,7 @@ Public Class frmInPutDataImp
 
             strSql = "SELECT TOP 1 * FROM " & sTempTableName
 
-            Dim objSourceTable As DataTable = Me.InDBAccess.QueryData(strSql, "").Tables(0)
-
-            Return objSourceTable
+            Return Me.InDBAccess.QueryData(strSql, "").Tables(0)
         Catch ex As UserException
             Throw
         Catch ex As Exception
@@ -266,9 +262,8 @@ Public Class frmInPutDataImp
         StuCodeField = ""
 
         Dim objSourceMap As DataTable
-        Dim updateClause_fm, updateClause_dm As String
+        Dim updateClause_fm As String
         updateClause_fm = ""
-        updateClause_dm = ""
         OnCompare = ""
         SelectTargetCol = ""
 
@@ -481,8 +476,7 @@ Public Class frmInPutDataImp
 #Region "=="
     Private Function InputDataDBF() As Boolean
 
-        Dim TargetCol, strSql As String
-        Dim ColsArray As New ArrayList
+        Dim strSql As String
 
         Try
             modPublic.gUserInfo.AppInfo(Me, "开始导入数据……", Nothing)
@@ -579,9 +573,7 @@ Public Class frmInPutDataImp
 
             strSql = "SELECT TOP 1 * FROM " & sTempTableName
 
-            Dim objSourceTable As DataTable = Me.InDBAccess.QueryData(strSql, "").Tables(0)
-
-            Return objSourceTable
+            Return Me.InDBAccess.QueryData(strSql, "").Tables(0)
         Catch ex As UserException
             Throw
         Catch ex As Exception

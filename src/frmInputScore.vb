@@ -114,14 +114,12 @@ Public Class frmInputScore
         Try
             Dim BufferString As String = Space(256)
             Dim i As Integer
-            Dim SearchString As String
             Dim Str As String
             Dim ShortPath As String
             Dim FolderPath As String
             Dim TempTableName As String
             butSure.Enabled = False
             ErrArrayList.Clear()
-            SearchString = "ON CSTR(D.s_exam_room ) = TRIM(S.S_room_num)  "
             gUserInfo.AppInfo(Me, "正在导入，请稍候...")
             FolderPath = Trim(txtPath.Text)
             Dim FileName As String
@@ -129,7 +127,7 @@ Public Class frmInputScore
                 Str = FolderPath & "\" & FileName
                 ' The call writes the 8.3 short form of the path into BufferString and returns its
                 ' length; Left keeps only that many characters.
-                i = GetShortPathName(Str, BufferString, 256)
+                i = GetShortPathName(Str, BufferString, Len(BufferString))
                 ShortPath = Microsoft.VisualBasic.Left(BufferString, i)
                 ShortPath = Replace(ShortPath, vbNullChar, "").Trim
                 ' File name and folder come from the short path, so the SELECT below names the

@@ -103,7 +103,7 @@ Public Class frmOutPutData
                 Throw New CommonException.UserException("请输入正确的导出数据源！")
             End If
             irow = OutGrid.Rows.Count - 1
-            gUserInfo.AppInfo(Me, "数据导出成功! 共计操作数据 [" & CStr(irow) & "] 条")
+            gUserInfo.AppInfo(Me, "数据导出成功! 共计操作数据 [" & irow & "] 条")
         Catch ex As Exception
             ' Every failure leaves here as a UserException, so btnSure_Click shows it through
             ' AppInfo.
@@ -147,7 +147,7 @@ Public Class frmOutPutData
             ' Disabled after success so the same export cannot be run twice from this dialog.
             btnSure.Enabled = False
         Catch ex As CommonException.UserException
-            gUserInfo.AppInfo(Me, CType(ex, Exception).Message)
+            gUserInfo.AppInfo(Me, ex.Message)
         Catch ex As Exception
             MsgBox(ex.Message + vbCrLf + vbCrLf + "可能的错误原因有：Excel程序正在运行！", MsgBoxStyle.Exclamation, "提示")
         End Try

@@ -79,10 +79,9 @@ Public Class frmOutPutXML
     End Sub
 
     Private Sub btnSure_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSure.Click
-        Dim aDataSet As New DataSet, aTable As DataTable, tmpTable As DataTable
-        Dim conTableName, OutXMLFileName, EncryptFileName As String
+        Dim aDataSet As New DataSet, tmpTable As DataTable
+        Dim OutXMLFileName, EncryptFileName As String
         Dim aColumn As DataColumn
-        conTableName = Nothing
         OutXMLFileName = Nothing
         objAddEncrypt = New AddEncrypt
         Try
@@ -148,10 +147,9 @@ Public Class frmOutPutXML
             Next
             Dim jloop As Integer
             For jloop = 0 To SchoolNames.Count - 1
-                Dim aView As New DataView
                 ' Single quotes in a school name are doubled so the name cannot end the RowFilter
                 ' string literal early. Each school's rows are sorted by 学号 before export.
-                aView = New DataView(tmpTable, "学校='" & SchoolNames.Item(jloop).ToString.Replace("'", "''") & "'", "学号", DataViewRowState.CurrentRows)
+                Dim aView As New DataView(tmpTable, "学校='" & SchoolNames.Item(jloop).ToString.Replace("'", "''") & "'", "学号", DataViewRowState.CurrentRows)
                 ' Tables are cleared on each pass so that every file holds only the current
                 ' school's table.
                 aDataSet.Tables.Clear()
