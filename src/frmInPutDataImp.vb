@@ -131,15 +131,15 @@ Public Class frmInPutDataImp
         '准备Excel导入数据
         Try
             modPublic.gUserInfo.AppInfo(Me, "开始导入数据……", Nothing)
-            Dim FilePath As String = CreateConnStr(False)
+            Dim ExcelPath As String = CreateConnStr(False)
             ConnStr = ""
             Dim ExcelStr As String
             If Not InOtherDataBase Then
                 ExcelStr = "EXCEL 8.0;"
                 InputTableName = Me.cboSheetName.Text
-                ExcelStr = "'" & FilePath & "' '" & ExcelStr & ConnStr & "'"
+                ExcelStr = "'" & ExcelPath & "' '" & ExcelStr & ConnStr & "'"
             Else
-                ExcelStr = "'" & FilePath & "'"
+                ExcelStr = "'" & ExcelPath & "'"
             End If
 
             Dim objSourceTable As DataTable = CheckTableExist(InDBAccess, InputTableName, ExcelStr)

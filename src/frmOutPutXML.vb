@@ -79,7 +79,7 @@ Public Class frmOutPutXML
     End Sub
 
     Private Sub btnSure_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSure.Click
-        Dim aDataSet As New DataSet, tmpTable As DataTable
+        Dim aSchoolDataSet As New DataSet, tmpTable As DataTable
         Dim OutXMLFileName, EncryptFileName As String
         Dim aColumn As DataColumn
         OutXMLFileName = Nothing
@@ -152,9 +152,9 @@ Public Class frmOutPutXML
                 Dim aView As New DataView(tmpTable, "学校='" & SchoolNames.Item(jloop).ToString.Replace("'", "''") & "'", "学号", DataViewRowState.CurrentRows)
                 ' Tables are cleared on each pass so that every file holds only the current
                 ' school's table.
-                aDataSet.Tables.Clear()
-                aDataSet.Tables.Add(aView.ToTable)
-                aDataSet.WriteXml(txtPath.Text & "\" & SchoolNames.Item(jloop).ToString & ".XML", XmlWriteMode.WriteSchema)
+                aSchoolDataSet.Tables.Clear()
+                aSchoolDataSet.Tables.Add(aView.ToTable)
+                aSchoolDataSet.WriteXml(txtPath.Text & "\" & SchoolNames.Item(jloop).ToString & ".XML", XmlWriteMode.WriteSchema)
                 OutXMLFileName = txtPath.Text & "\" & SchoolNames.Item(jloop).ToString & ".XML"
                 EncryptFileName = txtPath.Text & "\" & SchoolNames.Item(jloop).ToString & ".ETOP"
                 Try
